@@ -1,0 +1,23 @@
+Imports System.Linq
+Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
+
+Namespace PowerPoint2013Wrapper.A14
+	Public Class ImageLayer
+		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.ImageLayer)
+
+		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.ImageLayer)
+			MyBase.New(document, src)
+		End Sub
+
+        Private _imageEffect As ImageEffect
+        Public ReadOnly Property ImageEffect As ImageEffect
+            Get
+                ' Only the first ImageEffect child is wrapped, and any others are ignored. With
+                ' none present the property returns Nothing and stays uncached.
+                If Source.Elements(Of DocumentFormat.OpenXml.Office2010.Drawing.ImageEffect)().Count() = 0 Then Return Nothing
+                If _imageEffect Is Nothing Then _imageEffect = New ImageEffect(Document, Source.Elements(Of DocumentFormat.OpenXml.Office2010.Drawing.ImageEffect)().FirstOrDefault())
+                Return _imageEffect
+            End Get
+        End Property
+    End Class
+End Namespace

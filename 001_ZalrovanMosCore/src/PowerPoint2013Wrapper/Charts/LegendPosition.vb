@@ -1,0 +1,22 @@
+Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
+
+Namespace PowerPoint2013Wrapper.Charts
+	Public Class LegendPosition
+        Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.LegendPosition)
+
+        Public Sub New (document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.LegendPosition)
+            MyBase.New (document, src)
+        End Sub
+
+        ''' <summary>
+        ''' A position element without a val attribute is reported as Top, so callers cannot tell it
+        ''' apart from an explicit top setting.
+        ''' </summary>
+        Public ReadOnly Property Value As DocumentFormat.OpenXml.Drawing.Charts.LegendPositionValues
+            Get
+                If Source.Val Is Nothing Then return DocumentFormat.OpenXml.Drawing.Charts.LegendPositionValues.Top
+                Return Source.Val.Value
+            End Get
+        End Property
+    End Class
+End Namespace

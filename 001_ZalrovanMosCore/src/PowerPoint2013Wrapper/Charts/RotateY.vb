@@ -1,0 +1,25 @@
+Imports DocumentFormat.OpenXml.Packaging
+Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+
+Namespace PowerPoint2013Wrapper.Charts
+    Public Class RotateY
+        Inherits Wrapper(Of OpenXml.RotateY)
+
+        Public Sub New(document As PresentationDocument, source As OpenXml.RotateY)
+            MyBase.New(document, source)
+        End Sub
+
+        Public ReadOnly Property Val As UShort
+            Get
+                ' Nothing converts to 0 for UShort, so a missing rotation looks like a rotation of
+                ' 0.
+                If Me.Source.Val Is Nothing Then
+                    Return Nothing
+                Else
+                    Return Me.Source.Val.Value
+                End If
+            End Get
+        End Property
+    End Class
+
+End Namespace

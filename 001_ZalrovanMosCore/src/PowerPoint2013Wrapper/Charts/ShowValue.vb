@@ -1,0 +1,23 @@
+Imports DocumentFormat.OpenXml.Packaging
+Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+
+Namespace PowerPoint2013Wrapper.Charts
+    ''' <summary>
+    ''' Exposes whether a data label shows its value.
+    ''' </summary>
+    Public Class ShowValue
+        Inherits Wrapper(Of OpenXml.ShowValue)
+
+        Public Sub New(document As PresentationDocument, source As OpenXml.ShowValue)
+            MyBase.New(document, source)
+        End Sub
+
+        Public ReadOnly Property Value As Boolean
+            Get
+                ' The attribute is read on every call rather than copied at construction.
+                Return Me.Source.Val.Value
+            End Get
+        End Property
+
+    End Class
+End Namespace

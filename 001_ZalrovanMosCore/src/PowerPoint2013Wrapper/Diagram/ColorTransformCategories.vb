@@ -1,0 +1,66 @@
+Imports DocumentFormat.OpenXml.Packaging
+Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+
+Namespace PowerPoint2013Wrapper.Diagram
+
+    ''' <summary>
+    ''' A list of colour categories, filled at construction in document order.
+    ''' </summary>
+    Public Class ColorTransformCategories
+        Inherits ListWrapper(Of OpenXml.ColorTransformCategories, ColorTransformCategory)
+
+        Private ReadOnly _colorTransformCategories As IEnumerable(Of ColorTransformCategory)
+
+        Public Sub New(document As PresentationDocument, source As OpenXml.ColorTransformCategories)
+            MyBase.New(document, source)
+
+            ' Every category child is added. Duplicates are kept, and an empty source gives an
+            ' empty list.
+            For Each colorTransformCategory In source.Elements(Of OpenXml.ColorTransformCategory)
+                Me.Add(New ColorTransformCategory(document, colorTransformCategory))
+            Next
+
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' Type and priority are copied once at construction.
+    ''' </summary>
+    Public Class ColorTransformCategory
+        Inherits Wrapper(Of OpenXml.ColorTransformCategory)
+
+
+        Private ReadOnly _type As String
+        Private ReadOnly _priority As UInt32
+
+        Public Sub New(document As PresentationDocument, source As OpenXml.ColorTransformCategory)
+
+            MyBase.New(document, source)
+
+            ' A missing type leaves Type as Nothing.
+            If source.Type IsNot Nothing Then
+                _type = source.Type.Value
+            End If
+
+            ' A missing priority reads as 0, the same as an explicit priority of 0.
+            If source.Priority IsNot Nothing Then
+                _priority = source.Priority.Value
+            End If
+
+        End Sub
+
+        Public ReadOnly Property Type As String
+            Get
+                Return _type
+            End Get
+        End Property
+
+        Public ReadOnly Property Priority As UInt32
+            Get
+                Return _priority
+            End Get
+        End Property
+
+    End Class
+End Namespace

@@ -1,0 +1,10 @@
+Imports Access = Microsoft.Office.Interop.Access
+Imports nbAccess = Zalrovan.Mos.Access2013
+
+Public Class StartupWorker4_38
+    Inherits AbstractAccessStartupWorker
+    Public Overrides Sub InitializeStartup()
+        ' Opens the report in design view; the name must match the database object.
+        Me.OpenReportWithDesignView("おすすめツアー一覧", False)
+    End Sub
+End Class

@@ -1,0 +1,11 @@
+Imports Zalrovan.Mos.Core
+
+Public Class StartupWorker2_18
+    Inherits AbstractAccessStartupWorker
+
+    Public Overrides Sub InitializeStartup()
+        ' Opens the relationships window, with no table or form open.
+        OpenRelationShip()
+    End Sub
+
+End Class
