@@ -1,0 +1,2 @@
+Public Module Placeholder
+End Module
