@@ -1,13 +1,12 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.A14
 	''' <summary>
 	''' Exposes the pencil-sketch attributes of an artistic line drawing effect as plain integers.
 	''' </summary>
 	Public Class ArtisticLineDrawing
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.ArtisticLineDrawing)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.ArtisticLineDrawing)
 
-        Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.ArtisticLineDrawing)
+        Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.ArtisticLineDrawing)
             MyBase.New(document, src)
         End Sub
 

@@ -1,13 +1,12 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.A14
 	''' <summary>
 	''' Exposes the brightness and contrast attributes of an image effect as plain integers.
 	''' </summary>
 	Public Class BrightnessContrast
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.BrightnessContrast)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.BrightnessContrast)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.BrightnessContrast)
+		Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.BrightnessContrast)
 			MyBase.New(document, src)
 		End Sub
 

@@ -1,4 +1,3 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.A14
 	''' <summary>
@@ -6,9 +5,9 @@ Namespace PowerPoint2013Wrapper.A14
 	''' effect element.
 	''' </summary>
 	Public Class ImageEffect
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.ImageEffect)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.ImageEffect)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.ImageEffect)
+		Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.ImageEffect)
 			MyBase.New(document, src)
 		End Sub
 

@@ -1,11 +1,10 @@
 Imports System.Linq
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.A14
 	Public Class ImageLayer
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.ImageLayer)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.ImageLayer)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.ImageLayer)
+		Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.ImageLayer)
 			MyBase.New(document, src)
 		End Sub
 

@@ -1,4 +1,3 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.A14
 	''' <summary>
@@ -6,9 +5,9 @@ Namespace PowerPoint2013Wrapper.A14
 	''' reused, and is Nothing when no layer exists.
 	''' </summary>
 	Public Class ImageProperties
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.ImageProperties)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Office2010.Drawing.ImageProperties)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.ImageProperties)
+		Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Office2010.Drawing.ImageProperties)
 			MyBase.New(document, src)
 		End Sub
 

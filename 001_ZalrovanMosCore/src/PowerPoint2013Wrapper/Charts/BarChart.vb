@@ -1,18 +1,17 @@
 Imports System.Collections.Generic
 Imports System.Linq
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' Wraps a bar chart and all of its series.
 	''' </summary>
 	Public Class BarChart
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.BarChart)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.BarChart)
 
 		Private ReadOnly _slide As Presentation.Slide
 		Private ReadOnly _barChartSeries As IEnumerable(Of BarChartSeries)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.BarChart)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.BarChart)
 			MyBase.New(document, src)
 			_slide = slide
 			' Series are wrapped once here, in document order, so series added to the element
@@ -32,14 +31,14 @@ Namespace PowerPoint2013Wrapper.Charts
 	''' leaves the matching property Nothing.
 	''' </summary>
 	Public Class BarChartSeries
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.BarChartSeries)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.BarChartSeries)
 
 		Private ReadOnly _slide As Presentation.Slide
 		Private ReadOnly _seriesText As SeriesText
 		Private ReadOnly _categoryAxisData As CategoryAxisData
 		Private ReadOnly _values As Values
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.BarChartSeries)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.BarChartSeries)
 			MyBase.New(document, src)
 			_slide = slide
 

@@ -1,16 +1,15 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' Category labels of a series. Only a string reference is wrapped.
 	''' </summary>
 	Public Class CategoryAxisData
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.CategoryAxisData)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.CategoryAxisData)
 
 		Private ReadOnly _slide As Presentation.Slide
 		Private ReadOnly _stringReference As StringReference
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.CategoryAxisData)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.CategoryAxisData)
 			MyBase.New(document, src)
 			_slide = slide
 

@@ -1,16 +1,15 @@
 Imports System.Linq
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' Wraps a chart's title, plot area and legend.
 	''' </summary>
 	Public Class Chart
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Chart)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Chart)
 		Private ReadOnly _slide As Presentation.Slide
 		Private ReadOnly _chartDrawing As DocumentFormat.OpenXml.Packaging.ChartDrawingPart
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.Chart)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.Chart)
 			MyBase.New(document, src)
 			_slide = slide
             ' The plot area is wrapped eagerly, and a chart without one leaves PlotArea as
@@ -55,11 +54,11 @@ Namespace PowerPoint2013Wrapper.Charts
     ''' Wraps a chart space together with the package part it was loaded from.
     ''' </summary>
     Public Class ChartSpace
-        Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.ChartSpace)
+        Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.ChartSpace)
 
         Private ReadOnly _slide As Presentation.Slide
         Private ReadOnly _chartPart As Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Packaging.ChartPart
-        Public Sub New (document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.ChartSpace)
+        Public Sub New (document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.ChartSpace)
             MyBase.New(document, src)
             _slide=slide
             ' The chart part is wrapped only when the chart space holds a chart element. Otherwise

@@ -1,14 +1,13 @@
 Imports System
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' Wraps a chart style and exposes its id.
 	''' </summary>
 	Public Class ChartStyle
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Office2013.Drawing.ChartStyle.ChartStyle)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Office2013.Drawing.ChartStyle.ChartStyle)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Office2013.Drawing.ChartStyle.ChartStyle)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Office2013.Drawing.ChartStyle.ChartStyle)
 			MyBase.New(document, src)
 		End Sub
 
@@ -30,9 +29,9 @@ Namespace PowerPoint2013Wrapper.Charts
 	''' Wraps a chart color style and exposes its id.
 	''' </summary>
 	Public Class ColorStyle
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Office2013.Drawing.ChartStyle.ColorStyle)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Office2013.Drawing.ChartStyle.ColorStyle)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Office2013.Drawing.ChartStyle.ColorStyle)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Office2013.Drawing.ChartStyle.ColorStyle)
 			MyBase.New(document, src)
 		End Sub
 

@@ -1,13 +1,12 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' Wraps the position setting of data labels.
 	''' </summary>
 	Public Class DataLabelPosition
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.DataLabelPosition)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.DataLabelPosition)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.DataLabelPosition)
+		Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.DataLabelPosition)
 			MyBase.New(document, src)
 		End Sub
 

@@ -1,12 +1,11 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' Wraps a data labels element, exposing whether values are shown and where the labels sit.
 	''' </summary>
 	Public Class DataLabels
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.DataLabels)
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.DataLabels)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.DataLabels)
+		Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.DataLabels)
 			MyBase.New(document, src)
 		End Sub
 

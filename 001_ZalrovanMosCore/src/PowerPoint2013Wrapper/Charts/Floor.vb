@@ -1,13 +1,12 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' Wraps a 3-D chart floor, exposing only its thickness.
 	''' </summary>
 	Public Class Floor
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Floor)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Floor)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.Floor)
+		Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.Floor)
             MyBase.New(document, src)
         End Sub
 

@@ -1,4 +1,3 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
@@ -6,10 +5,10 @@ Namespace PowerPoint2013Wrapper.Charts
 	''' "0.00".
 	''' </summary>
 	Public Class FormatCode
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.FormatCode)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.FormatCode)
 		Private ReadOnly _slide As Presentation.Slide
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.FormatCode)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.FormatCode)
 			MyBase.New(document, src)
 			_slide = slide
 		End Sub

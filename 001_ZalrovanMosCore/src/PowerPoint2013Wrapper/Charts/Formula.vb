@@ -1,4 +1,3 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
@@ -6,11 +5,11 @@ Namespace PowerPoint2013Wrapper.Charts
 	''' "Sheet1!$B$2:$B$5".
 	''' </summary>
 	Public Class Formula
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Formula)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Formula)
 
 		Private ReadOnly _slide As Presentation.Slide
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.Formula)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.Formula)
 			MyBase.New(document, src)
 			_slide = slide
 		End Sub

@@ -1,14 +1,13 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
     ''' <summary>
     ''' Wraps a chart legend, exposing only its position.
     ''' </summary>
     Public Class Legend
-        Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Legend)
+        Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Legend)
 
 
-        Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.Legend)
+        Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.Legend)
             MyBase.New(document, src)
         End Sub
 

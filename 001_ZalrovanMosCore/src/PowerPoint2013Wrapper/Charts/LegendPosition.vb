@@ -1,10 +1,9 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	Public Class LegendPosition
-        Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.LegendPosition)
+        Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.LegendPosition)
 
-        Public Sub New (document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.LegendPosition)
+        Public Sub New (document As PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.LegendPosition)
             MyBase.New (document, src)
         End Sub
 

@@ -1,17 +1,16 @@
 Imports System.Collections.Generic
 Imports System.Linq
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' Wraps a line chart, its series and its chart-level data labels.
 	''' </summary>
 	Public Class LineChart
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.LineChart)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.LineChart)
 		Private ReadOnly _slide As Presentation.Slide
 		Private ReadOnly _lineChartSeries As IEnumerable(Of LineChartSeries)
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.LineChart)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.LineChart)
 			MyBase.New(document, src)
 			_slide = slide
 			' Series are wrapped once here, in document order, so series added to the element
@@ -42,14 +41,14 @@ Namespace PowerPoint2013Wrapper.Charts
 	''' child of each kind is used, and a missing one leaves its property Nothing.
 	''' </summary>
 	Public Class LineChartSeries
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.LineChartSeries)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.LineChartSeries)
 		Private ReadOnly _slide As Presentation.Slide
 		Private ReadOnly _seriesText As SeriesText
         Private ReadOnly _categoryAxisData As CategoryAxisData
         Private ReadOnly _values As Values
 		Private ReadOnly _marker As Marker
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.LineChartSeries)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.LineChartSeries)
 			MyBase.New(document, src)
 			_slide = slide
 

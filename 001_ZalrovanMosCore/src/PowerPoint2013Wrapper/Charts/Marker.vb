@@ -1,14 +1,13 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' Wraps a series marker, exposing only its symbol.
 	''' </summary>
 	Public Class Marker
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Marker)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.Marker)
 		Private ReadOnly _symbol As Symbol
 
-        Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.Marker)
+        Public Sub New(document As PresentationDocument, src As DocumentFormat.OpenXml.Drawing.Charts.Marker)
             MyBase.New(document, src)
             ' Symbol is wrapped eagerly, and a marker without a symbol element leaves Symbol as
             ' Nothing.

@@ -1,4 +1,3 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
@@ -6,13 +5,13 @@ Namespace PowerPoint2013Wrapper.Charts
 	''' cached with the chart.
 	''' </summary>
 	Public Class NumberReference
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.NumberReference)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.NumberReference)
 
 		Private ReadOnly _slide As Presentation.Slide
 		Private ReadOnly _formula As Formula
 		Private ReadOnly _numberingCache As NumberingCache
 
-		Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.NumberReference)
+		Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.NumberReference)
 			MyBase.New(document, src)
 			_slide = slide
 

@@ -1,16 +1,15 @@
-Imports Zalrovan.Mos.Core.PowerPoint2013Wrapper.OpenXml.Presentation
 
 Namespace PowerPoint2013Wrapper.Charts
 	''' <summary>
 	''' One cached numeric point, with its index and its value.
 	''' </summary>
 	Public Class NumericPoint
-		Inherits Presentation.Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.NumericPoint)
+		Inherits Wrapper(Of DocumentFormat.OpenXml.Drawing.Charts.NumericPoint)
 
 		Private ReadOnly _slide As Presentation.Slide
 		Private ReadOnly _numericValue As NumericValue
 
-        Public Sub New(document As DocumentFormat.OpenXml.Packaging.PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.NumericPoint)
+        Public Sub New(document As PresentationDocument, slide As Presentation.Slide, src As DocumentFormat.OpenXml.Drawing.Charts.NumericPoint)
             MyBase.New (document, src)
             _slide = slide
             If src.NumericValue IsNot Nothing Then

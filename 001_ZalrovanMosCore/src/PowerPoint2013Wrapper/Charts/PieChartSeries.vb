@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     ''' <summary>
@@ -7,27 +7,27 @@ Namespace PowerPoint2013Wrapper.Charts
     ''' edits to the source element are not seen. Only the first child of each kind is used.
     ''' </summary>
     Public Class PieChartSeries
-        Inherits Wrapper(Of OpenXml.PieChartSeries)
+        Inherits Wrapper(Of C.PieChartSeries)
 
         Private ReadOnly _slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide
         Private ReadOnly _seriesText As SeriesText
         Private ReadOnly _categoryAxisData As CategoryAxisData
         Private ReadOnly _values As Values
 
-        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As OpenXml.PieChartSeries)
+        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As C.PieChartSeries)
             MyBase.New(document, source)
             _slide = slide
             ' Each property stays Nothing when its child element is absent, so callers must check
             ' before going deeper.
-            If source.Elements(Of OpenXml.SeriesText)().FirstOrDefault() IsNot Nothing Then
-                _seriesText = New SeriesText(document, slide, source.Elements(Of OpenXml.SeriesText)().FirstOrDefault())
+            If source.Elements(Of C.SeriesText)().FirstOrDefault() IsNot Nothing Then
+                _seriesText = New SeriesText(document, slide, source.Elements(Of C.SeriesText)().FirstOrDefault())
             End If
-            If source.Elements(Of OpenXml.CategoryAxisData)().FirstOrDefault() IsNot Nothing Then
-                _categoryAxisData = New CategoryAxisData(document, slide, source.Elements(Of OpenXml.CategoryAxisData)().FirstOrDefault())
+            If source.Elements(Of C.CategoryAxisData)().FirstOrDefault() IsNot Nothing Then
+                _categoryAxisData = New CategoryAxisData(document, slide, source.Elements(Of C.CategoryAxisData)().FirstOrDefault())
             End If
             ' Only the first Values element is wrapped, even if the series holds more.
-            If source.Elements(Of OpenXml.Values)().FirstOrDefault() IsNot Nothing Then
-                _values = New Values(document, slide, source.Elements(Of OpenXml.Values)().FirstOrDefault())
+            If source.Elements(Of C.Values)().FirstOrDefault() IsNot Nothing Then
+                _values = New Values(document, slide, source.Elements(Of C.Values)().FirstOrDefault())
             End If
         End Sub
 

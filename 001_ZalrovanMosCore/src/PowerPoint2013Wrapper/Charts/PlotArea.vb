@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     ''' <summary>
@@ -7,11 +7,11 @@ Namespace PowerPoint2013Wrapper.Charts
     ''' on every call and returns Nothing when that chart kind is absent.
     ''' </summary>
     Public Class PlotArea
-        Inherits Wrapper(Of OpenXml.PlotArea)
+        Inherits Wrapper(Of C.PlotArea)
 
         Private ReadOnly _slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide
 
-        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As OpenXml.PlotArea)
+        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As C.PlotArea)
             MyBase.New(document, source)
             _slide = slide
         End Sub
@@ -23,7 +23,7 @@ Namespace PowerPoint2013Wrapper.Charts
         Private _lineChart As LineChart
         Public ReadOnly Property LineChart As LineChart
             Get
-                Dim sourceChild = Source.Elements(Of OpenXml.LineChart)().FirstOrDefault()
+                Dim sourceChild = Source.Elements(Of C.LineChart)().FirstOrDefault()
                 If sourceChild Is Nothing Then
                     Return Nothing
                 Else
@@ -42,7 +42,7 @@ Namespace PowerPoint2013Wrapper.Charts
         Private _barChart As BarChart
         Public ReadOnly Property BarChart As BarChart
             Get
-                Dim sourceChild = Source.Elements(Of OpenXml.BarChart)().FirstOrDefault()
+                Dim sourceChild = Source.Elements(Of C.BarChart)().FirstOrDefault()
                 If sourceChild Is Nothing Then
                     Return Nothing
                 Else
@@ -61,7 +61,7 @@ Namespace PowerPoint2013Wrapper.Charts
         Private _pieChart As PieChart
         Public ReadOnly Property PieChart As PieChart
             Get
-                Dim sourceChild = Source.Elements(Of OpenXml.PieChart)().FirstOrDefault()
+                Dim sourceChild = Source.Elements(Of C.PieChart)().FirstOrDefault()
                 If sourceChild Is Nothing Then
                     Return Nothing
                 Else
@@ -79,7 +79,7 @@ Namespace PowerPoint2013Wrapper.Charts
         Private _pie3DChart As Pie3DChart
         Public ReadOnly Property Pie3DChart As Pie3DChart
             Get
-                Dim sourceChild = Source.Elements(Of OpenXml.Pie3DChart)().FirstOrDefault()
+                Dim sourceChild = Source.Elements(Of C.Pie3DChart)().FirstOrDefault()
                 If sourceChild Is Nothing Then
                     Return Nothing
                 Else

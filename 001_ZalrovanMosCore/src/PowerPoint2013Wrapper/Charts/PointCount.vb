@@ -1,13 +1,13 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     Public Class PointCount
-        Inherits Wrapper(Of OpenXml.PointCount)
+        Inherits Wrapper(Of C.PointCount)
 
         Private ReadOnly _slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide
 
-        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As OpenXml.PointCount)
+        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As C.PointCount)
             MyBase.New(document, source)
             _slide = slide
         End Sub

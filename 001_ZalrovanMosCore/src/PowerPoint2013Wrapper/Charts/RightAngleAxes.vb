@@ -1,11 +1,11 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     Public Class RightAngleAxes
-        Inherits Wrapper(Of OpenXml.RightAngleAxes)
+        Inherits Wrapper(Of C.RightAngleAxes)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.RightAngleAxes)
+        Public Sub New(document As PresentationDocument, source As C.RightAngleAxes)
             MyBase.New(document, source)
         End Sub
 

@@ -1,11 +1,11 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     Public Class RotateX
-        Inherits Wrapper(Of OpenXml.RotateX)
+        Inherits Wrapper(Of C.RotateX)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.RotateX)
+        Public Sub New(document As PresentationDocument, source As C.RotateX)
             MyBase.New(document, source)
         End Sub
 

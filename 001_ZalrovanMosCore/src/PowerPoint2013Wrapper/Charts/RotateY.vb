@@ -1,11 +1,11 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     Public Class RotateY
-        Inherits Wrapper(Of OpenXml.RotateY)
+        Inherits Wrapper(Of C.RotateY)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.RotateY)
+        Public Sub New(document As PresentationDocument, source As C.RotateY)
             MyBase.New(document, source)
         End Sub
 

@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     ''' <summary>
@@ -7,12 +7,12 @@ Namespace PowerPoint2013Wrapper.Charts
     ''' leaves StringReference as Nothing.
     ''' </summary>
     Public Class SeriesText
-        Inherits Wrapper(Of OpenXml.SeriesText)
+        Inherits Wrapper(Of C.SeriesText)
 
         Private ReadOnly _slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide
         Private ReadOnly _stringReference As StringReference
 
-        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As OpenXml.SeriesText)
+        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As C.SeriesText)
             MyBase.New(document, source)
             _slide = slide
             ' The wrapper is built once, at construction. StringReference stays Nothing when the

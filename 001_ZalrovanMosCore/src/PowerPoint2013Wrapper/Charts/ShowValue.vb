@@ -1,14 +1,14 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     ''' <summary>
     ''' Exposes whether a data label shows its value.
     ''' </summary>
     Public Class ShowValue
-        Inherits Wrapper(Of OpenXml.ShowValue)
+        Inherits Wrapper(Of C.ShowValue)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.ShowValue)
+        Public Sub New(document As PresentationDocument, source As C.ShowValue)
             MyBase.New(document, source)
         End Sub
 

@@ -1,17 +1,17 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     ''' <summary>
     ''' One cached text point of a chart series.
     ''' </summary>
     Public Class StringPoint
-        Inherits Wrapper(Of OpenXml.StringPoint)
+        Inherits Wrapper(Of C.StringPoint)
 
         Private ReadOnly _slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide
         Private ReadOnly _numericValue As NumericValue
 
-        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As OpenXml.StringPoint)
+        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As C.StringPoint)
             MyBase.New(document, source)
             _slide = slide
             ' NumericValue stays Nothing when the point has no value child. It is wrapped once and

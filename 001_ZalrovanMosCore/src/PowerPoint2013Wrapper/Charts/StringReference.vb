@@ -1,18 +1,18 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     ''' <summary>
     ''' Wraps a cell-reference string together with its cached text.
     ''' </summary>
     Public Class StringReference
-        Inherits Wrapper(Of OpenXml.StringReference)
+        Inherits Wrapper(Of C.StringReference)
 
         Private ReadOnly _slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide
         Private ReadOnly _formula As Formula
         Private ReadOnly _stringCache As StringCache
 
-        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As OpenXml.StringReference)
+        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As C.StringReference)
             MyBase.New(document, source)
             _slide = slide
             ' Both children are wrapped once, here. Each stays Nothing when its element is absent,

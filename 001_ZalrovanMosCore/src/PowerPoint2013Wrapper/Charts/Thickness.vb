@@ -1,14 +1,14 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     ''' <summary>
     ''' Wraps a chart thickness value as a Byte.
     ''' </summary>
     Public Class Thickness
-        Inherits Wrapper(Of OpenXml.Thickness)
+        Inherits Wrapper(Of C.Thickness)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.Thickness)
+        Public Sub New(document As PresentationDocument, source As C.Thickness)
             MyBase.New(document, source)
 
         End Sub

@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
 
@@ -7,11 +7,11 @@ Namespace PowerPoint2013Wrapper.Charts
     ''' Holds the slide for this element but exposes no data beyond the base wrapper.
     ''' </summary>
     Public Class UserShapes
-        Inherits Wrapper(Of OpenXml.UserShapes)
+        Inherits Wrapper(Of C.UserShapes)
 
         Private ReadOnly _slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide
 
-        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As OpenXml.UserShapes)
+        Public Sub New(document As PresentationDocument, slide As Zalrovan.Mos.Core.PowerPoint2013Wrapper.Presentation.Slide, source As C.UserShapes)
             MyBase.New(document, source)
             _slide = slide
         End Sub

@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Charts
+Imports C = DocumentFormat.OpenXml.Drawing.Charts
 
 Namespace PowerPoint2013Wrapper.Charts
     ''' <summary>
@@ -7,9 +7,9 @@ Namespace PowerPoint2013Wrapper.Charts
     ''' take one.
     ''' </summary>
     Public Class View3D
-        Inherits Wrapper(Of OpenXml.View3D)
+        Inherits Wrapper(Of C.View3D)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.View3D)
+        Public Sub New(document As PresentationDocument, source As C.View3D)
             MyBase.New(document, source)
         End Sub
 

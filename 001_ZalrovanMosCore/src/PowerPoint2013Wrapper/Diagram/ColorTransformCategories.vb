@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports D = DocumentFormat.OpenXml.Drawing.Diagrams
 
 Namespace PowerPoint2013Wrapper.Diagram
 
@@ -7,16 +7,16 @@ Namespace PowerPoint2013Wrapper.Diagram
     ''' A list of colour categories, filled at construction in document order.
     ''' </summary>
     Public Class ColorTransformCategories
-        Inherits ListWrapper(Of OpenXml.ColorTransformCategories, ColorTransformCategory)
+        Inherits ListWrapper(Of D.ColorTransformCategories, ColorTransformCategory)
 
         Private ReadOnly _colorTransformCategories As IEnumerable(Of ColorTransformCategory)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.ColorTransformCategories)
+        Public Sub New(document As PresentationDocument, source As D.ColorTransformCategories)
             MyBase.New(document, source)
 
             ' Every category child is added. Duplicates are kept, and an empty source gives an
             ' empty list.
-            For Each colorTransformCategory In source.Elements(Of OpenXml.ColorTransformCategory)
+            For Each colorTransformCategory In source.Elements(Of D.ColorTransformCategory)
                 Me.Add(New ColorTransformCategory(document, colorTransformCategory))
             Next
 
@@ -28,13 +28,13 @@ Namespace PowerPoint2013Wrapper.Diagram
     ''' Type and priority are copied once at construction.
     ''' </summary>
     Public Class ColorTransformCategory
-        Inherits Wrapper(Of OpenXml.ColorTransformCategory)
+        Inherits Wrapper(Of D.ColorTransformCategory)
 
 
         Private ReadOnly _type As String
         Private ReadOnly _priority As UInt32
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.ColorTransformCategory)
+        Public Sub New(document As PresentationDocument, source As D.ColorTransformCategory)
 
             MyBase.New(document, source)
 

@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports D = DocumentFormat.OpenXml.Drawing.Diagrams
 
 Namespace PowerPoint2013Wrapper.Diagram
     ''' <summary>
@@ -7,7 +7,7 @@ Namespace PowerPoint2013Wrapper.Diagram
     ''' source are not seen.
     ''' </summary>
     Public Class Connection
-        Inherits Wrapper(Of OpenXml.Connection)
+        Inherits Wrapper(Of D.Connection)
 
         Private ReadOnly _destinationId As String
         Private ReadOnly _destinationPosition As UInt32
@@ -21,9 +21,9 @@ Namespace PowerPoint2013Wrapper.Diagram
         ''' This value is used when the Type attribute is absent, so a missing type is reported as
         ''' UnknownRelationship.
         ''' </summary>
-        Private ReadOnly _type As OpenXml.ConnectionValues = OpenXml.ConnectionValues.UnknownRelationship
+        Private ReadOnly _type As D.ConnectionValues = D.ConnectionValues.UnknownRelationship
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.Connection)
+        Public Sub New(document As PresentationDocument, source As D.Connection)
 
             MyBase.New(document, source)
             ' Id properties stay Nothing when their attribute is absent.
@@ -100,7 +100,7 @@ Namespace PowerPoint2013Wrapper.Diagram
             End Get
         End Property
 
-        Public ReadOnly Property Type As OpenXml.ConnectionValues
+        Public ReadOnly Property Type As D.ConnectionValues
             Get
                 Return _type
             End Get

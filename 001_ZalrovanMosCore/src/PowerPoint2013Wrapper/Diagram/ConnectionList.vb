@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports D = DocumentFormat.OpenXml.Drawing.Diagrams
 
 Namespace PowerPoint2013Wrapper.Diagram
 
@@ -8,12 +8,12 @@ Namespace PowerPoint2013Wrapper.Diagram
     ''' list.
     ''' </summary>
     Public Class ConnectionList
-        Inherits ListWrapper(Of OpenXml.ConnectionList, Connection)
+        Inherits ListWrapper(Of D.ConnectionList, Connection)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.ConnectionList)
+        Public Sub New(document As PresentationDocument, source As D.ConnectionList)
             MyBase.New(document, source)
 
-            For Each connection In source.Elements(Of OpenXml.Connection)
+            For Each connection In source.Elements(Of D.Connection)
                 Me.Add(New Connection(document, connection))
             Next
         End Sub

@@ -1,17 +1,17 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports D = DocumentFormat.OpenXml.Drawing.Diagrams
 
 Namespace PowerPoint2013Wrapper.Diagram
     ''' <summary>
     ''' Root of a diagram's data model.
     ''' </summary>
     Public Class DataModelRoot
-        Inherits Wrapper(Of OpenXml.DataModelRoot)
+        Inherits Wrapper(Of D.DataModelRoot)
 
         Private ReadOnly _pointList As PointList
         Private ReadOnly _connectionList As ConnectionList
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.DataModelRoot)
+        Public Sub New(document As PresentationDocument, source As D.DataModelRoot)
             MyBase.New(document, source)
             ' Either list stays Nothing when its element is absent. That is different from a
             ' present but empty list, so callers must test for Nothing before counting.

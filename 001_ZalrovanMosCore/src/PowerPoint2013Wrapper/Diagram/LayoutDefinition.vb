@@ -1,14 +1,14 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports D = DocumentFormat.OpenXml.Drawing.Diagrams
 
 Namespace PowerPoint2013Wrapper.Diagram
     ''' <summary>
     ''' Gives access to a layout definition only through the base wrapper. It adds no properties.
     ''' </summary>
     Public Class LayoutDefinition
-        Inherits Wrapper(Of OpenXml.LayoutDefinition)
+        Inherits Wrapper(Of D.LayoutDefinition)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.LayoutDefinition)
+        Public Sub New(document As PresentationDocument, source As D.LayoutDefinition)
 
             MyBase.New(document, source)
 

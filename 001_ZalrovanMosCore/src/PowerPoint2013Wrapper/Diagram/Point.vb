@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports D = DocumentFormat.OpenXml.Drawing.Diagrams
 
 Namespace PowerPoint2013Wrapper.Diagram
     ''' <summary>
@@ -7,14 +7,14 @@ Namespace PowerPoint2013Wrapper.Diagram
     ''' TextBody is wrapped on first access.
     ''' </summary>
     Public Class Point
-        Inherits Wrapper(Of OpenXml.Point)
+        Inherits Wrapper(Of D.Point)
 
-        Private ReadOnly _type As OpenXml.PointValues
+        Private ReadOnly _type As D.PointValues
         Private ReadOnly _propertySet As PropertySet
         Private ReadOnly _shapeProperties As ShapeProperties
         Private _textBody As TextBody
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.Point)
+        Public Sub New(document As PresentationDocument, source As D.Point)
 
             MyBase.New(document, source)
 
@@ -35,7 +35,7 @@ Namespace PowerPoint2013Wrapper.Diagram
 
         End Sub
 
-        Public ReadOnly Property Type As OpenXml.PointValues
+        Public ReadOnly Property Type As D.PointValues
             Get
                 Return _type
             End Get

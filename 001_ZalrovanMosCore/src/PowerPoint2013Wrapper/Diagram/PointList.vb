@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports D = DocumentFormat.OpenXml.Drawing.Diagrams
 
 Namespace PowerPoint2013Wrapper.Diagram
 
@@ -7,12 +7,12 @@ Namespace PowerPoint2013Wrapper.Diagram
     ''' All points in document order, of every point type. An empty source gives an empty list.
     ''' </summary>
     Public Class PointList
-        Inherits ListWrapper(Of OpenXml.PointList, Point)
+        Inherits ListWrapper(Of D.PointList, Point)
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.PointList)
+        Public Sub New(document As PresentationDocument, source As D.PointList)
             MyBase.New(document, source)
 
-            For Each elm In source.Elements(Of OpenXml.Point)
+            For Each elm In source.Elements(Of D.Point)
                 Me.Add(New Point(document, elm))
             Next
 

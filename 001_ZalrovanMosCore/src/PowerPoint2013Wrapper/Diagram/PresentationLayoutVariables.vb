@@ -1,16 +1,16 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports D = DocumentFormat.OpenXml.Drawing.Diagrams
 
 Namespace PowerPoint2013Wrapper.Diagram
     ''' <summary>
     ''' Wraps layout variables. Only the direction setting is exposed.
     ''' </summary>
     Public Class PresentationLayoutVariables
-        Inherits Wrapper(Of OpenXml.PresentationLayoutVariables)
+        Inherits Wrapper(Of D.PresentationLayoutVariables)
 
         Private ReadOnly _direction As Direction
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.PresentationLayoutVariables)
+        Public Sub New(document As PresentationDocument, source As D.PresentationLayoutVariables)
 
             MyBase.New(document, source)
             ' Direction stays Nothing when the element is absent. A present element with no value

@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports OpenXml = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports D = DocumentFormat.OpenXml.Drawing.Diagrams
 
 Namespace PowerPoint2013Wrapper.Diagram
     ''' <summary>
@@ -7,7 +7,7 @@ Namespace PowerPoint2013Wrapper.Diagram
     ''' construction. PresentationName and WidthScale are read from the source on each call.
     ''' </summary>
     Public Class PropertySet
-        Inherits Wrapper(Of OpenXml.PropertySet)
+        Inherits Wrapper(Of D.PropertySet)
 
         Private ReadOnly _layoutTypeId As String
         Private ReadOnly _layoutCategoryId As String
@@ -17,7 +17,7 @@ Namespace PowerPoint2013Wrapper.Diagram
         Private ReadOnly _colorCategoryId As String
         Private ReadOnly _presentationLayoutVariables As PresentationLayoutVariables
 
-        Public Sub New(document As PresentationDocument, source As OpenXml.PropertySet)
+        Public Sub New(document As PresentationDocument, source As D.PropertySet)
             MyBase.New(document, source)
 
             ' Each string stays Nothing when its attribute is absent, so callers must handle

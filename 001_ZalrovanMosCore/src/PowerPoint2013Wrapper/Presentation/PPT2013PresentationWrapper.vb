@@ -202,8 +202,8 @@ Namespace PowerPoint2013Wrapper.Presentation
                        source As DocumentFormat.OpenXml.Presentation.CommentExtensionList)
             MyBase.New(document, source)
             ' Only direct CommentExtension children are wrapped, in document order.
-            For Each item In source.Elements(Of DocumentFormat.OpenXml.Presentation.CommentExtension)()
-                Add(New CommentExtension(document, item))
+            For Each element In source.Elements(Of DocumentFormat.OpenXml.Presentation.CommentExtension)()
+                Add(New CommentExtension(document, element))
             Next
         End Sub
     End Class
@@ -244,10 +244,10 @@ Namespace PowerPoint2013Wrapper.Presentation
             If Source Is Nothing Then
                 Return
             End If
-            For Each item In Source
+            For Each element In Source
                 ' Every child of the comment list is cast to Comment. A child element of any other
                 ' type throws InvalidCastException here.
-                Add(New Comment(document, DirectCast(item, DocumentFormat.OpenXml.Presentation.Comment)))
+                Add(New Comment(document, DirectCast(element, DocumentFormat.OpenXml.Presentation.Comment)))
             Next
         End Sub
     End Class
@@ -615,8 +615,8 @@ Namespace PowerPoint2013Wrapper.Presentation
         Private Sub Initialize(document As PresentationDocument)
             ' This walks the same element that was just assigned to Source. Every child must be a
             ' CustomShow, or DirectCast throws InvalidCastException.
-            For Each item In document.Presentation.Base.CustomShowList
-                Add(New CustomShow(document, DirectCast(item, DocumentFormat.OpenXml.Presentation.CustomShow)))
+            For Each element In document.Presentation.Base.CustomShowList
+                Add(New CustomShow(document, DirectCast(element, DocumentFormat.OpenXml.Presentation.CustomShow)))
             Next
         End Sub
     End Class
@@ -687,8 +687,8 @@ Namespace PowerPoint2013Wrapper.Presentation
         Private Sub Initialize(slide As Slide)
             ' Requires the slide's element to have common slide data and a shape tree. If either
             ' is missing, a NullReferenceException is thrown.
-            For Each item In slide.Source.CommonSlideData.ShapeTree.Elements(Of DocumentFormat.OpenXml.Presentation.GraphicFrame)()
-                Add(New GraphicFrame(Document, slide, item))
+            For Each element In slide.Source.CommonSlideData.ShapeTree.Elements(Of DocumentFormat.OpenXml.Presentation.GraphicFrame)()
+                Add(New GraphicFrame(Document, slide, element))
             Next
         End Sub
     End Class

@@ -338,8 +338,8 @@ Namespace PowerPoint2013Wrapper.Presentation
                 Dim x_id As UInteger = _document.Presentation.SlideMasterIdList(x_uri)
                 Dim y_id As UInteger = _document.Presentation.SlideMasterIdList(y_uri)
 
-                Dim x_number As Integer = _document.Presentation.SlideMasterIdList.Values.IndexOf(x_id)
-                Dim y_number As Integer = _document.Presentation.SlideMasterIdList.Values.IndexOf(y_id)
+                Dim x_number As Integer = _document.Presentation.SlideMasterIdList.Values.ToList().IndexOf(x_id)
+                Dim y_number As Integer = _document.Presentation.SlideMasterIdList.Values.ToList().IndexOf(y_id)
 
                 Return x_number.CompareTo(y_number)
             End Function
@@ -439,8 +439,8 @@ Namespace PowerPoint2013Wrapper.Presentation
                 Dim x_id As UInteger = _document.Presentation.SlideIdList(x_uri)
                 Dim y_id As UInteger = _document.Presentation.SlideIdList(y_uri)
 
-                Dim x_number As Integer = _document.Presentation.SlideIdList.Values.IndexOf(x_id)
-                Dim y_number As Integer = _document.Presentation.SlideIdList.Values.IndexOf(y_id)
+                Dim x_number As Integer = _document.Presentation.SlideIdList.Values.ToList().IndexOf(x_id)
+                Dim y_number As Integer = _document.Presentation.SlideIdList.Values.ToList().IndexOf(y_id)
 
                 Return x_number.CompareTo(y_number)
             End Function
