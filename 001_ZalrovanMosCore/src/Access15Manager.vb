@@ -778,7 +778,7 @@ Public Class Access15Manager
         Dim i As Integer = 0
         While (-1 < i) AndAlso (i <= max)
             Try
-                Return DirectCast(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("73A4C9C1-D68D-11D0-98BF-00A0C90DC8D9"))), Microsoft.Office.Interop.Access.Application)
+                Return DirectCast(CreateObject(ApplicationProgID), Microsoft.Office.Interop.Access.Application)
             Catch ex As Exception
                 If i = max Then
                     Throw
@@ -844,7 +844,7 @@ Public Class Access15Manager
 #Region "IsLoadedチェック"
 
 #Region "モーダルチェック"
-    Protected Function HasNonModalWindow() As Boolean
+    Protected Overloads Function HasNonModalWindow() As Boolean
         ' Static locals are built once per instance and reused on every call.
         Static dialogCaptions As New List(Of String) _
             From {"bosa_sdm_msword", "NUIDialog"}

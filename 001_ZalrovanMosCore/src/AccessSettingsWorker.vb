@@ -15,8 +15,8 @@ Public Class AccessSettingsWorker
     ''' any earlier one.
     ''' </summary>
     Protected Overrides Sub BackupSettingsInner()
-        _vbaWarnings = Access2013RegistryValue(Of Integer).VBAWarnings.GetValueByRegistry
-        _showHiddenObjects = Access2013RegistryValue(Of Boolean).ShowHiddenObjects.GetValueByRegistry
+        _vbaWarnings = AccessRegistryValue(Of Integer).VBAWarnings.GetValueByRegistry
+        _showHiddenObjects = AccessRegistryValue(Of Boolean).ShowHiddenObjects.GetValueByRegistry
     End Sub
 
     Protected Overrides Sub RemoveBackupSettingsInner()
@@ -28,15 +28,15 @@ Public Class AccessSettingsWorker
     ''' Writes fixed values while the test runs, whatever the user had set.
     ''' </summary>
     Protected Overrides Sub RemoveSettingsInner()
-        Access2013RegistryValue(Of Integer).VBAWarnings.SetValueToRegistry(1)
-        Access2013RegistryValue(Of Boolean).ShowHiddenObjects.SetValueToRegistry(False)
+        AccessRegistryValue(Of Integer).VBAWarnings.SetValueToRegistry(1)
+        AccessRegistryValue(Of Boolean).ShowHiddenObjects.SetValueToRegistry(False)
     End Sub
 
     Protected Overrides Sub RestoreSettingsInner()
         ' Without a backup, or after RemoveBackupSettingsInner, this writes 0 and False, because
         ' Nothing is the default for value types.
-        Access2013RegistryValue(Of Integer).VBAWarnings.SetValueToRegistry(_vbaWarnings)
-        Access2013RegistryValue(Of Boolean).ShowHiddenObjects.SetValueToRegistry(_showHiddenObjects)
+        AccessRegistryValue(Of Integer).VBAWarnings.SetValueToRegistry(_vbaWarnings)
+        AccessRegistryValue(Of Boolean).ShowHiddenObjects.SetValueToRegistry(_showHiddenObjects)
     End Sub
 
 End Class

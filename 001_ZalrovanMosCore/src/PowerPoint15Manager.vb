@@ -713,7 +713,7 @@ Public Class PowerPoint15Manager
 		Return newStatus
 	End Function
 
-	Protected Function HasNonModalWindow() As Boolean
+	Protected Overloads Function HasNonModalWindow() As Boolean
 		' Static locals are built once per instance, and with the singleton that means once.
 		Static captions As New List(Of String) From {"bosa_sdm_msword", "NUIDialog"}
 		Static commands As New List(Of String) From {"新しい行頭文字の定義"}

@@ -2,6 +2,30 @@ Imports System.IO
 
 Public Class ResourcesForm : Implements ITileForm
     Private _imageIndex As Integer = 0
+    Private _firstLocation As Point
+    Private _firstSize As Size
+    Public Shadows Property Location As Point Implements ITileForm.Location
+        Get
+            Return MyBase.Location
+        End Get
+        Set(value As Point)
+            _firstLocation = value
+            MyBase.Location = value
+        End Set
+    End Property
+    Public Shadows Property Size As Size Implements ITileForm.Size
+        Get
+            Return MyBase.Size
+        End Get
+        Set(value As Size)
+            _firstSize = value
+            MyBase.Size = value
+        End Set
+    End Property
+    Public Sub InitializeFirstPositionAndSize() Implements ITileForm.InitializeFirstPositionAndSize
+        MyBase.Location = _firstLocation
+        MyBase.Size = _firstSize
+    End Sub
     ''' <summary>
     ''' Setting this rebuilds the whole list at once, so TestContent must already be set, because
     ''' the rebuild reads it.

@@ -463,6 +463,8 @@ Public Class TestManager
     ''' 【練習モード】事前イベント
     ''' </summary>
     Private Sub InitializeStartup_PracticeMode(ByVal question As MosDataSet.QuestionRow)
+        Dim allWorker = AssemblyUtility.GetStartupWorker("StartupWorkerAll", _currentOfficeManager)
+        If allWorker IsNot Nothing Then allWorker.InitializeStartup()
         Dim workerName = GetStartupWorkerName(question)
         Dim worker = AssemblyUtility.GetStartupWorker(workerName, _currentOfficeManager)
         ' A question without a startup worker needs no startup step.

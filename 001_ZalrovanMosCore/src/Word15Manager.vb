@@ -46,7 +46,7 @@ Public Class Word15Manager
             ' Created on first read, including after QuitInner has released it, so reading
             ' this property can start the program.
             If _application Is Nothing Then
-                _application = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("000209FF-0000-0000-C000-000000000046"))), Microsoft.Office.Interop.Word.Application)
+                _application = CType(CreateObject(ApplicationProgID), Microsoft.Office.Interop.Word.Application)
 
             End If
             Return _application

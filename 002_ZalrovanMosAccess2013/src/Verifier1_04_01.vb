@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_04_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "社員"
+    Private Const ForeignTableName As String = "会議室予約"
+
     ''' <summary>
     ''' 実データへの保存を行います.
     ''' </summary>

@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_05_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "社員"
+    Private Const FieldName As String = "氏名"
+
     ''' <summary>
     ''' 実データへの保存を行います.
     ''' </summary>

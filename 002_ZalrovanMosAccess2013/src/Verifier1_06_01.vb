@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_06_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "会議室"
+    Private Const FieldName As String = "会議室名"
+
     ''' <summary>
     ''' Microsoft社の実データに対して検証を行うならTrue.
     ''' もし、「データを見て適切な制約を指定する」タイプの検証なら、Microsoft社実データを検証する意味が無いため、

@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_07_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "会議室"
+    Private Const FieldName As String = "会議室NO"
+    Private Const MeanSize As Integer = 4
+
     ''' <summary>
     ''' 実データへの保存を行います.
     ''' </summary>

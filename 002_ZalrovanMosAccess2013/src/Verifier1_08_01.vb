@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier1_08_01 : Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "会議室"
+    Private Const FieldName As String = "定員"
+    Private Const MeanFormat As String = "0""名"""
+
     Protected Overrides ReadOnly Property IsNeedMistakeCheckAtReal() As Boolean
         Get
             Return True

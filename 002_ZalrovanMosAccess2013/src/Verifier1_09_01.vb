@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier1_09_01 : Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "会議室"
+    Private Const FieldName As String = "備考"
+
     ''' <summary>
     ''' The table must already be closed for VerifyInner to pass, so there is nothing to save.
     ''' </summary>

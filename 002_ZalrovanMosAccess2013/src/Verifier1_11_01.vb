@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier1_11_01 : Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "会議室予約"
+    Private Const FieldName As String = "予約NO"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acTable, TableName)
     End Sub

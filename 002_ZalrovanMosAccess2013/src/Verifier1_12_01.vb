@@ -8,6 +8,8 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier1_12_01 : Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "会議室予約"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acTable, TableName)
     End Sub

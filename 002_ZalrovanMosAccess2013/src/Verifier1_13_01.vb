@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier1_13_01 : Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "会議室予約"
+    Private Const MeanFormat As String = "Long Date"
+
     ''' <summary>
     ''' Fields are checked in this order, and the first failure ends the check.
     ''' </summary>

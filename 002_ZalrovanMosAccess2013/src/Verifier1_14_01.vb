@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier1_14_01 : Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "社員"
+    Private Const MeanOrderBy As String = "[社員].[フリガナ]"
+
     Protected Overrides Sub SaveInner()
         ' Saving the table stores the sort applied in datasheet view into its OrderBy property.
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acTable, TableName)

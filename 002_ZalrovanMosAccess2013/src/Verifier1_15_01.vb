@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier1_15_01 : Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "社員"
+    Private Const AfterFieldName As String = "部署名"
+
     Private Shared ReadOnly FieldNames As New List(Of String) From {"社員ID", "氏名", "フリガナ", AfterFieldName, "内線"}
 
     Protected Overrides Sub SaveInner()

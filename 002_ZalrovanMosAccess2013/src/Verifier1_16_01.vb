@@ -4,6 +4,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_16_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "社員"
+    Private Const FieldName As String = "フリガナ"
+
     ''' <summary>
     ''' This task needs nothing saved before checking.
     ''' </summary>

@@ -4,6 +4,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_17_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "大会議室抽出"
+
     ''' <summary>
     ''' These are the only source tables accepted for the query's fields.
     ''' </summary>

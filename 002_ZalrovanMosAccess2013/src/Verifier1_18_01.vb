@@ -4,6 +4,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_18_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "大会議室抽出"
+    Private Const ExpectedValue As String = "会議室 INNER JOIN 会議室予約 ON 会議室.会議室NO = 会議室予約.会議室NO"
+
     ''' <summary>
     ''' The query is saved under QueryName before verification reads it back from QueryDefs.
     ''' </summary>

@@ -4,6 +4,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_19_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "大会議室抽出"
+
     ''' <summary>
     ''' These are two equivalent ways of writing the same OR condition. Each pattern ends with CR
     ''' LF, so the clause must close its line in the stored SQL.

@@ -4,6 +4,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_20_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "部署集計"
+
     ''' <summary>
     ''' This is the shape where the count column reports 会議室予約 as its source table.
     ''' </summary>

@@ -4,6 +4,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_21_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "部署集計"
+
     ''' <summary>
     ''' These are lowercase because they are compared with SQL lowered first. Any letter case in the
     ''' saved query still matches.

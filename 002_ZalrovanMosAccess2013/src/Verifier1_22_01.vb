@@ -5,6 +5,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_22_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "部署集計"
+    Private Const FieldName As String = "会議室NOのカウント"
+    Private Const MeanTitle As String = "予約件数"
+
     ''' <summary>
     ''' This is turned on for this task, so the property check in VerifyInnerMistake also applies.
     ''' </summary>

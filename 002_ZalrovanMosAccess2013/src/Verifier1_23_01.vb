@@ -7,6 +7,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_23_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "会議室利用状況"
+
     Public Sub New()
     End Sub
 

@@ -7,6 +7,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_24_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "会議室予約画面"
+
     Public Sub New()
     End Sub
 

@@ -7,6 +7,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_25_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "会議室予約画面"
+    Private Const MeanBackColor As Integer = 13431551
+    Private Const MeanTitle As String = "会議室予約入力"
+
     Public Sub New()
     End Sub
 

@@ -6,6 +6,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_26_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "会議室予約画面"
+    Private Const MeanHeight As Integer = 2835
+
     Public Sub New()
     End Sub
 

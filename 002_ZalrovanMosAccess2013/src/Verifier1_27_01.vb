@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_27_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "会議室予約画面"
+    Private Const SubFormName As String = "会議室利用状況サブフォーム"
+
     Public Sub New()
     End Sub
 

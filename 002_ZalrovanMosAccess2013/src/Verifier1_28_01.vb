@@ -7,6 +7,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_28_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "会議室予約画面"
+    Private Const SubFormName As String = "会議室利用状況サブフォーム"
+    Private Const MeanSubFormInnerFormWidth As Integer = 6803
+
     Public Sub New()
     End Sub
 

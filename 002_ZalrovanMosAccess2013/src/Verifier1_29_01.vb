@@ -6,6 +6,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier1_29_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "会議室予約画面"
+
     Public Sub New()
         ' Strings are matched exactly, so a form without the brackets, without the table name,
         ' or with DESC added does not match.

@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core.Access15Manager
 Public Class Verifier1_30_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "予約一覧表"
+    Private Const MeanRecordSource As String = "予約明細"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acReport, ReportName)
     End Sub

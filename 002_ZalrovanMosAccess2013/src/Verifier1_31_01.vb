@@ -7,6 +7,11 @@ Imports Zalrovan.Mos.Core.Access15Manager
 Public Class Verifier1_31_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "予約一覧表"
+    Private Const MeanRecordSource As String = "予約明細"
+    Private Const MeanGroupLevel0 As String = "会議室NO"
+    Private Const MeanGroupLevel1 As String = "使用日"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acReport, ReportName)
     End Sub

@@ -7,6 +7,10 @@ Imports Zalrovan.Mos.Core.Access15Manager
 Public Class Verifier1_33_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "予約一覧表"
+    Private Const PropertyName As String = "Theme Resource Name"
+    Private Const MeanThemeName As String = "オーガニック"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acReport, ReportName)
     End Sub

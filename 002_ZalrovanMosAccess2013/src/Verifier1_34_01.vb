@@ -7,6 +7,8 @@ Imports Zalrovan.Mos.Core.Access15Manager
 Public Class Verifier1_34_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "予約一覧表"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acReport, ReportName)
     End Sub

@@ -8,6 +8,8 @@ Imports Zalrovan.Mos.Core.Access15Manager
 Public Class Verifier1_35_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "予約一覧表"
+
     ''' <summary>
     ''' Nothing is saved; this check only reads printer settings.
     ''' </summary>

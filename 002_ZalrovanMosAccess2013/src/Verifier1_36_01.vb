@@ -7,6 +7,8 @@ Imports Zalrovan.Mos.Core.Access15Manager
 Public Class Verifier1_36_01
     Inherits AbstractAccessVerifier
 
+    Private Const OptionName As String = "Auto Compact"
+
     Protected Overrides Sub SaveInner()
         ' 保存するものはない
     End Sub

@@ -10,6 +10,8 @@ Imports System.IO
 Public Class Verifier2_01_01
     Inherits AbstractAccessVerifier
 
+    Private Const MeanDataBaseName As String = "講座受講管理.accdb"
+
 #Region "Property/Member"
     Private Shared ReadOnly MeanTableNameList As New List(Of String) From {"会員名簿", "講座", "講座区分", "申込"}
 #End Region

@@ -6,6 +6,10 @@ Imports Microsoft.Office.Interop
 Partial Public Class Verifier2_10_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "講座"
+    Private Const FieldName As String = "日数"
+    Private Const MeanValidationRule As String = "Between1And30"
+
 #Region "IAccessVerifierの実装"
 
 #Region "プロパティ"

@@ -4,6 +4,9 @@ Imports Microsoft.Office.Interop
 Partial Public Class Verifier2_11_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "講座"
+    Private Const FieldName As String = "区分コード"
+
 #Region "IAccessVerifierの実装"
 
 #Region "プロパティ"

@@ -6,6 +6,10 @@ Imports Microsoft.Office.Interop
 Partial Public Class Verifier2_12_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "講座"
+    Private Const FieldName As String = "申込受付中"
+    Private Const DefaultValue As String = "Yes"
+
 #Region "IAccessVerifierの実装"
 
 #Region "プロパティ"

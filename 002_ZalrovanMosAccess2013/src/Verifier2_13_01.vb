@@ -7,6 +7,9 @@ Imports Microsoft.Office.Interop
 Partial Public Class Verifier2_13_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "講座"
+    Private Const FieldName As String = "講座名"
+
 #Region "IAccessVerifierの実装"
 
 #Region "プロパティ"

@@ -6,6 +6,9 @@ Imports Microsoft.Office.Interop
 Partial Public Class Verifier2_14_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "申込"
+    Private Const FieldName As String = "支払方法"
+
 #Region "IAccessVerifierの実装"
 
 #Region "プロパティ"

@@ -13,6 +13,8 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier2_22_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "コンピュータ講座抽出"
+
     ''' <summary>
     ''' Fields whose SourceTable is not one of these tables are skipped. They are not counted
     ''' against the learner.

@@ -12,6 +12,9 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier2_23_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "コンピュータ講座抽出"
+    Private Const ExpectedValue As String = "(講座.区分コード)=""C"""
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acQuery, QueryName)
     End Sub

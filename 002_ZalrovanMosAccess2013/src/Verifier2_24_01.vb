@@ -12,6 +12,10 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier2_24_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "コンピュータ講座抽出"
+    Private Const MeanFilter As String = "(講座.講座名) Like ""*Excel*"""
+    Private Const MeanOrderBy As String = "ORDER BY 申込.申込日"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acQuery, QueryName)
     End Sub

@@ -12,6 +12,9 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier2_25_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "コンピュータ講座抽出"
+    Private Const FieldName As String = "区分コード"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acQuery, QueryName)
     End Sub

@@ -13,6 +13,9 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier2_26_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "コンピュータ講座抽出"
+    Private Const TableName As String = "コンピュータ講座受講名簿"
+
     Protected Overrides Sub SaveInner()
     End Sub
 

@@ -11,6 +11,8 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier2_27_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "旧講座一覧"
+
     Protected Overrides Sub SaveInner()
     End Sub
 

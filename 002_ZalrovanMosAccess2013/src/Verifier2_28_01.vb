@@ -12,6 +12,8 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier2_28_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "講座入力"
+
     ''' <summary>
     ''' A name counts only when it belongs to a TextBox or a CheckBox. Other controls with the same
     ''' name are ignored.

@@ -9,6 +9,10 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier2_29_01
     Inherits AbstractAccessVerifier
+
+    Private Const FormName As String = "講座入力"
+    Private Const MeanTitle As String = "講座情報入力"
+
     Public Sub New()
     End Sub
 

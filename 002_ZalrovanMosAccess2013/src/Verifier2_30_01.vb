@@ -9,6 +9,11 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier2_30_01
 	Inherits AbstractAccessVerifier
+
+    Private Const FormName As String = "講座入力"
+    Private Const MeanName As String = "区分選択"
+    Private Const MeanRowSource As String = "講座区分"
+
 	Public Sub New()
 
 	End Sub

@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier2_31_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "講座入力"
+    Private Const PropertyName As String = "Theme Resource Name"
+    Private Const MeanThemeName As String = "レトロスペクト"
+
 
     Protected Overrides Sub SaveInner()
     End Sub

@@ -7,6 +7,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier2_33_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "旧会員一覧"
+
     Protected Overrides Sub SaveInner()
     End Sub
 

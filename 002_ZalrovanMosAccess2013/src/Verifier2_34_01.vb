@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class Verifier2_34_01
     Inherits AbstractAccessVerifier
+
+    Private Const ReportName As String = "都道府県別リスト"
+    Private Const MeanRecordSource As String = "会員名簿"
+
     Public Sub New()
 
     End Sub

@@ -10,6 +10,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier2_35_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "都道府県別リスト"
+    Private Const MeanRecordSource As String = "会員名簿"
+    Private Const MeanGroupLevel As String = "都道府県"
+
     Public Sub New()
     End Sub
 

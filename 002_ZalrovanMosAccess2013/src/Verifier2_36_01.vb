@@ -4,6 +4,11 @@ Imports Microsoft.Office.Interop.Access
 Public Class Verifier2_36_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "都道府県別リスト"
+    Private Const MeanRecordSource As String = "会員名簿"
+    Private Const MeanGroupLevel As String = "都道府県"
+    Private Const MeanOrderBy As String = "入会日"
+
     Protected Overrides Sub SaveInner()
 
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acReport, ReportName)

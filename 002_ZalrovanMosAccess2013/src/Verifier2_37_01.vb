@@ -4,6 +4,9 @@ Imports Microsoft.Office.Interop.Access
 Public Class Verifier2_37_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "都道府県別リスト"
+    Private Const MeanTitleCaption As String = "都道府県別会員リスト"
+
     Protected Overrides Sub SaveInner()
 
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acReport, ReportName)

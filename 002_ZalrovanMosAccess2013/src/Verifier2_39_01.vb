@@ -4,6 +4,11 @@ Imports Microsoft.Office.Interop.Access
 Public Class Verifier2_39_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "都道府県別リスト"
+    Private Const SectionName As String = "詳細"
+    Private Const MeanBackColor As Integer = 15921906
+    Private Const MeanBorderColor As Integer = 10921638
+
     Protected Overrides ReadOnly Property IsNeedMistakeCheckAtReal() As Boolean
         Get
             Return True
@@ -105,8 +110,7 @@ Public Class Verifier2_39_01
 
     ''' <summary>
     ''' Passes when every text box in the detail section has BorderStyle 0, BackStyle 1,
-    ''' MeanBackColor, BorderWidth 0 and MeanBorderColor. A detail section with no text boxes also
-    ''' passes, since both counts stay 0.
+    ''' MeanBackColor, BorderWidth 0 and MeanBorderColor. A detail section with no text boxes fails.
     ''' </summary>
     Protected Overrides Function VerifyInner() As Boolean
 
@@ -195,7 +199,7 @@ Public Class Verifier2_39_01
 
                 ' For example, with five text boxes where the third has a border, the loop stops
                 ' at 3 counted and 2 passing, so the result is False.
-                isMeanBackColor = targetControlCount = backColorControlCount
+                isMeanBackColor = targetControlCount > 0 AndAlso targetControlCount = backColorControlCount
 
                 Exit For
 

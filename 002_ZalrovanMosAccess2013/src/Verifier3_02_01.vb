@@ -14,6 +14,11 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_02_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "区分"
+    Private Const Field1Name As String = "区分"
+    Private Const Field2Name As String = "区分名"
+    Private Const MeanField2Size As Integer = 10
+
 #Region "基底クラスの実装"
 
     ''' <summary>

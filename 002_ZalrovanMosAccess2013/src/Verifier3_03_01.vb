@@ -12,6 +12,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_03_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "区分"
+
 #Region "基底クラスの実装"
 
     ''' <summary>

@@ -12,6 +12,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_04_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "顧客"
+    Private Const FieldName As String = "顧客名"
+
 #Region "基底クラスの実装"
 
     ''' <summary>

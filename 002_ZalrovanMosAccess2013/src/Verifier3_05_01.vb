@@ -13,6 +13,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_05_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "顧客"
+    Private Const FieldName As String = "区分"
+    Private Const MeanDefaultValue As String = """C"""
+
 #Region "基底クラスの実装"
 
     ''' <summary>

@@ -12,6 +12,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_07_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "顧客"
+
 #Region "基底クラスの実装"
 
     ''' <summary>

@@ -7,6 +7,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_08_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "受注"
+    Private Const FieldName As String = "受注日"
+    Private Const MeanFormat As String = "yyyy/mm/dd"
+
     ''' <summary>
     ''' データを保存します。
     ''' </summary>

@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_09_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "受注"
+    Private Const FieldName As String = "数量"
+
     ''' <summary>
     ''' データを保存します。
     ''' </summary>

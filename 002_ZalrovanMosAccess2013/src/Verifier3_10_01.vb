@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_10_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "顧客"
+    Private Const ForeignTableName As String = "受注"
+
     ''' <summary>
     ''' データを保存します。
     ''' </summary>

@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_11_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "区分"
+    Private Const ForeignTableName As String = "顧客"
+
     ''' <summary>
     ''' データを保存します。
     ''' </summary>

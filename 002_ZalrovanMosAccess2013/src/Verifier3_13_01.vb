@@ -7,6 +7,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_13_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "顧客区分一覧"
+
     ''' <summary>
     ''' Only query columns whose SourceTable is in this list are counted. It also holds only
     ''' keys that FieldNames has.
@@ -121,8 +123,7 @@ Public Class Verifier3_13_01
                         End If
 
                         field = Nothing
-                        ' In any mode other than Easy or Standard, count2 stays 0.
-                        If (Mode = TestMode.Easy) Then
+                        If (Mode <> TestMode.Standard) Then
                             count2 = Me.FiledsCount
                         ElseIf (Mode = TestMode.Standard) Then
                             ' FiledsCount was already cached at 2 by the width check above, so
@@ -155,7 +156,7 @@ Public Class Verifier3_13_01
                                 passCount += 1
                             Next
 
-                            ' passCount must equal count2 exactly: both columns in Easy,
+                            ' passCount must equal count2 exactly: both columns outside Standard,
                             ' exactly one in Standard. Exit For then leaves the query loop.
                             If passCount = count2 Then
                                 result = True

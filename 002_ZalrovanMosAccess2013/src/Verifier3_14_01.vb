@@ -8,6 +8,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_14_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "区分別顧客数"
+
     ''' <summary>
     ''' The patterns are matched against lowercased SQL, hence the lowercase id. Square brackets
     ''' around field names are optional.

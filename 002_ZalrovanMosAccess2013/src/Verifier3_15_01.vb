@@ -8,6 +8,10 @@ Public Class Verifier3_15_01
 
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "区分別顧客数"
+    Private Const FieldName As String = "顧客IDのカウント"
+    Private Const MeanTitle As String = "顧客数"
+
     Protected Overrides ReadOnly Property IsNeedMistakeCheckAtReal As Boolean
         Get
             Return True

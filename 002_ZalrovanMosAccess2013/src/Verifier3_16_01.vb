@@ -8,6 +8,11 @@ Public Class Verifier3_16_01
 
     Inherits AbstractAccessVerifier
 
+    Private Const MeanQueryName As String = "受注リスト"
+    Private Const MeanQueryNameReal As String = "受注明細"
+    Private Const TableName As String = "受注"
+    Private Const FieldName As String = "数量"
+
     ''' <summary>
     ''' Expected column order. FieldName is accepted only at the index it holds here, index 5, after
     ''' the five fixed columns.
@@ -76,7 +81,7 @@ Public Class Verifier3_16_01
                         ' A field counts only when its source table, name and position all match.
                         For ii = 0 To fields.Count - 1
                             field = fields(ii)
-                            count = count + 1
+                            If ii < FieldNamesOrder.Count AndAlso FieldNamesOrder(ii).Equals(field.Name) Then count = count + 1
                             ' Rejects a same-named column taken from another table.
                             If Not TableName.Equals(field.SourceTable) Then
                                 Continue For

@@ -8,6 +8,10 @@ Public Class Verifier3_17_01
 
     Inherits AbstractAccessVerifier
 
+    Private Const MeanQueryName As String = "受注リスト"
+    Private Const MeanQueryNameReal As String = "受注明細"
+    Private Const ExpectedValue As String = "ORDER BY 受注.受注日"
+
     ''' <summary>
     ''' Same name resolution as VerifyInner, so the query saved is the one checked. In Real mode
     ''' MeanQueryNameReal is the fallback when MeanQueryName is absent.

@@ -8,6 +8,11 @@ Public Class Verifier3_18_01
 
     Inherits AbstractAccessVerifier
 
+    Private Const MeanQueryName As String = "受注リスト"
+    Private Const MeanQueryNameReal As String = "受注明細"
+    Private Const ExpectedValue As String = "[単価]*[数量] AS 金額"
+    Private Const FieldName As String = "金額"
+
     Protected Overrides Sub SaveInner()
 
         Dim qn = MeanQueryName
@@ -64,7 +69,7 @@ Public Class Verifier3_18_01
                         Dim l_vIsExists2 = False
                         For ii = 0 To fields.Count - 1
                             field = fields(ii)
-                            count = count + 1
+                            If Not FieldName.Equals(field.Name) Then count = count + 1
                             If Not FieldName.Equals(field.Name) Then
                                 Continue For
                             End If
@@ -83,7 +88,7 @@ Public Class Verifier3_18_01
                         End If
 
                         If l_vIsExists2 Then
-                            If count = fields.Count Then
+                            If count = fields.Count - 1 Then
                                 l_vIsExists = True
                                 Exit For
                             End If

@@ -8,6 +8,10 @@ Public Class Verifier3_19_01
 
     Inherits AbstractAccessVerifier
 
+    Private Const MeanQueryName As String = "受注リスト"
+    Private Const MeanQueryNameReal As String = "受注明細"
+    Private Const MeanFormat As String = "Currency"
+
     ''' <summary>
     ''' Hides the inherited FieldName inside this class, so the calculated field is always looked up
     ''' as 金額.

@@ -16,6 +16,8 @@ Imports System.Text
 Public Class Verifier3_20_01
     Inherits AbstractAccessVerifier
 
+    Private Const MeanFileName As String = "受注リスト.xlsx"
+
     Protected Overrides Sub SaveInner()
 
     End Sub

@@ -4,6 +4,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_21_01
     Inherits AbstractAccessVerifier
 
+    Private Const MeanQueryName As String = "受注リスト"
+    Private Const MeanQueryNameReal As String = "受注明細"
+
     Protected Overrides Sub SaveInner()
 
     End Sub

@@ -3,6 +3,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_22_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "売上リスト_クロス集計"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acQuery, QueryName)
     End Sub

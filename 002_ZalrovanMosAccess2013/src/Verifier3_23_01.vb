@@ -12,6 +12,8 @@ Imports System.Linq
 Public Class Verifier3_23_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "顧客入力"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acForm, FormName)
     End Sub

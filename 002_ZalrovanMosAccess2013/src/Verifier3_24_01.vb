@@ -10,6 +10,11 @@ Imports System.Linq
 Public Class Verifier3_24_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "顧客入力"
+    Private Const TargetControlCaption As String = "区分"
+    Private Const LeftPointControlName As String = "顧客名"
+    Private Const TopPointControlName As String = "フリガナ"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acForm, FormName)
     End Sub

@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_26_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "顧客入力"
+    Private Const MeanPictureName As String = "ロゴ.png"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acForm, FormName)
     End Sub

@@ -8,6 +8,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_28_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "顧客入力"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acForm, FormName)
     End Sub

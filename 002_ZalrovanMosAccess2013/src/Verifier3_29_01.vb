@@ -9,6 +9,14 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_29_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "区分別売上"
+    Private Const MeanRecordSource As String = "売上リスト"
+    Private Const MeanGroupLevel1 As String = "区分"
+    Private Const MeanGroupLevel2 As String = "商品名"
+    Private Const MeanFooterTextBoxName As String = "AccessTotals金額"
+    Private Const MeanFooterTextBoxValue As String = "=Sum([金額])"
+    Private Const MeanFooterLabelCaption As String = "総計"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Access.AcObjectType.acReport, ReportName)
     End Sub

@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_30_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "区分別売上"
+    Private Const ControlSource As String = "=Now()"
+
     Protected Overrides Sub SaveInner()
 
     End Sub

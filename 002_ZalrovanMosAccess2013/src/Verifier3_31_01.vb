@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_31_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "区分別売上"
+    Private Const MeanTableName As String = "受注"
+    Private Const PictureName As String = "背景.jpg"
+
     Protected Overrides Sub SaveInner()
 
     End Sub

@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_32_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "売上管理ナビ"
+    Private Const MeanNavigationButtonCaption1 As String = "受注一覧"
+    Private Const MeanNavigationButtonCaption2 As String = "商品一覧"
+
     ''' <inheritdoc/>
     Protected Overrides Sub SaveInner()
         'オブジェクトデザインを保存
@@ -97,7 +101,7 @@ Public Class Verifier3_32_01
 
                 ' Adjacency is by collection index: buttons at 3 and 4 pass, while 4 and 3 or 3
                 ' and 5 fail.
-                IsMove0 = IsNavigationControlOK AndAlso (iNavigationButtonIndex1 = iNavigationButtonIndex2 - 1)
+                IsMove0 = IsNavigationControlOK AndAlso iNavigationButtonIndex1 >= 0 AndAlso (iNavigationButtonIndex1 = iNavigationButtonIndex2 - 1)
                 Exit For
 
             Next

@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_33_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "売上管理ナビ"
+    Private Const MeanLabelText As String = "売上管理メニュー"
+
     ''' <inheritdoc/>
     Protected Overrides Sub SaveInner()
         'do nothing

@@ -8,6 +8,11 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier3_34_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "売上管理ナビ"
+    Private Const StarupFormPropertyName As String = "StartUpForm"
+    Private Const AutoCompactOptionName As String = "Auto Compact"
+    Private Const RemovePersonalInformationOptionName As String = "Remove Personal Information"
+
     ''' <inheritdoc/>
     Protected Overrides Sub SaveInner()
         'do nothing

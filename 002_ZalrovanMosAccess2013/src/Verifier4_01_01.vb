@@ -8,6 +8,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_01_01
     Inherits AbstractAccessVerifier
 
+    Private Const MeanFileName As String = "ツアー管理.accdb"
+
     ''' <inheritdoc/>
     Protected Overrides Sub SaveInner()
         'do nothing

@@ -8,6 +8,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_02_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "MSysNavPaneGroups"
+
     ''' <summary>
     ''' 期待するFlag[1]
     ''' </summary>

@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_03_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "添乗員"
+    Private Const FileName As String = "添乗員管理.accdb"
+    Private Const MeanDescription As String = "添乗員管理データベースのリンクテーブル"
+
     ''' <inheritdoc/>
     Protected Overrides Sub SaveInner()
         'do nothing

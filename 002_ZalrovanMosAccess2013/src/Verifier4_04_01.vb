@@ -6,6 +6,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_04_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableNamePractice As String = "T_添乗員"
+    Private Const TableNameReal As String = "添乗員"
+
     ''' <inheritdoc/>
     Protected Overrides Sub SaveInner()
         'do nothing

@@ -8,6 +8,11 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_05_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "ツアー"
+    Private Const FieldName As String = "最少催行人数"
+    Private Const FieldTitle As String = "最少人数"
+    Private Const FieldSize As Integer = 4
+
     ''' <inheritdoc/>
     Protected Overrides ReadOnly Property IsNeedMistakeCheckAtReal() As Boolean
         Get

@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_06_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "顧客情報"
+    Private Const FieldName As String = "顧客ID"
+
     ''' <summary>
     ''' フィールドサイズ
     ''' </summary>

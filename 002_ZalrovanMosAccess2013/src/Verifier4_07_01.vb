@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_07_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "顧客情報"
+    Private Const FilterPropertyName As String = "Filter"
+    Private Const MeanFilterFormat As String = "([{0}].[都道府県]=""東京都"")"
+
     ''' <inheritdoc/>
     Protected Overrides Sub SaveInner()
         'do nothing

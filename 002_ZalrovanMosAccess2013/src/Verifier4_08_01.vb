@@ -8,6 +8,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_08_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "ツアー"
+
     ''' <summary>
     ''' データが含まれている件数
     ''' </summary>

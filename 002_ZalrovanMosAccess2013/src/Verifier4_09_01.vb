@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_09_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "顧客情報"
+    Private Const MeanOrderBy As String = "[顧客情報].[フリガナ]"
+
     Protected Overrides Sub SaveInner()
 
         ' Saves the table first, so a sort applied in the open datasheet is part of the stored

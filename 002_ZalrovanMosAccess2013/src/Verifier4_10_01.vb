@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_10_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "ツアー"
+    Private Const FieldName As String = "コース名"
+
     Protected Overrides ReadOnly Property IsNeedMistakeCheckAtReal As Boolean
         Get
             Return True

@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_11_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "予約"
+    Private Const FieldName As String = "予約ID"
+
     Protected Overrides Sub SaveInner()
         Me.WorkOfficeManager.DoCmdSave(Access.AcObjectType.acTable, Me.TableName)
     End Sub

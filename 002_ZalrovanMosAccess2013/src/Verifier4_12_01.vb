@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_12_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "予約"
+    Private Const FieldName As String = "予約ID"
+
     Protected Overrides Sub SaveInner()
         ' Saves the design first, so a primary key set in the open design view is included in the
         ' indexes read below.

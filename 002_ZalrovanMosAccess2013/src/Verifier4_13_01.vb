@@ -7,6 +7,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_13_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "予約"
+    Private Const FieldName As String = "コースID"
+    Private Const MeanFormat As String = "00"
+
     Protected Overrides ReadOnly Property IsNeedMistakeCheckAtReal As Boolean
         Get
             Return True

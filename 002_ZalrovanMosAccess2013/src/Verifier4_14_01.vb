@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_14_01
     Inherits AbstractAccessVerifier
 
+    Private Const TableName As String = "ツアー"
+    Private Const ForeignTableName As String = "予約"
+
     Protected Overrides Sub SaveInner()
 
     End Sub

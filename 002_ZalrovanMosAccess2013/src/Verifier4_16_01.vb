@@ -9,6 +9,8 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier4_16_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "おすすめツアー抽出"
+
     Private Shared ReadOnly TableNames As List(Of String) = _
         New List(Of String)(New String() {"ツアー"})
 

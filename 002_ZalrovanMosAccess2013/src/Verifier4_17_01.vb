@@ -4,6 +4,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_17_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "おすすめツアー抽出"
+
     ''' <summary>
     ''' These are four accepted spellings of one condition: a &gt;= and &lt;= pair or Between,
     ''' with the field name bracketed or not. Matching is by substring, so spacing, parentheses

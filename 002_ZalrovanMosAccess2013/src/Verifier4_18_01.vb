@@ -10,6 +10,8 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier4_18_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "ツアー予約リスト"
+
     Private Shared ReadOnly TableNames As List(Of String) = _
         New List(Of String)(New String() {"顧客情報", "ツアー", "予約"})
 

@@ -7,6 +7,9 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier4_19_01
     Inherits AbstractAccessVerifier
 
+    Private Const MeanQueryName As String = "ツアー予約リスト"
+    Private Const ExpectedValue As String = "ORDER BY 顧客情報.顧客ID"
+
     Protected Overrides Sub SaveInner()
         ' This saves MeanQueryName, the same query read below, not QueryName.
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acQuery, MeanQueryName)

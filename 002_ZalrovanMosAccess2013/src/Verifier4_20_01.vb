@@ -9,6 +9,9 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier4_20_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "ツアー予約リスト"
+    Private Const FieldName As String = "フリガナ"
+
     Protected Overrides Sub SaveInner()
     End Sub
 

@@ -8,6 +8,9 @@ Imports Microsoft.Office.Interop.Access.Dao
 Public Class Verifier4_22_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "ツアー別顧客抽出"
+    Private Const MeanFilter As String = "WHERE (((ツアー.コース名)=[コース名を入力してください]))"
+
     Protected Overrides Sub SaveInner()
 
     End Sub

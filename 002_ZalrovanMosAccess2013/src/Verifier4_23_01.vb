@@ -7,6 +7,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_23_01
     Inherits AbstractAccessVerifier
 
+    Private Const QueryName As String = "ツアー一覧_旧"
+
     Protected Overrides Sub SaveInner()
     End Sub
 

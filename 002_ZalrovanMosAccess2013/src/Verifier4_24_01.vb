@@ -10,6 +10,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_24_01
 	Inherits AbstractAccessVerifier
 
+	Private Const FormName As String = "顧客入力"
+
 	Private Shared ReadOnly ControlNames As New List(Of String)({
 		"顧客ID",
 		"氏名",

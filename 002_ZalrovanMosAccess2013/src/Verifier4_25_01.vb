@@ -10,6 +10,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_25_01
 	Inherits AbstractAccessVerifier
 
+	Private Const FormName As String = "顧客入力"
+	Private Const MeanBackColor As Integer = 5025058
+
 	Protected Overrides Sub SaveInner()
 		Me.WorkOfficeManager.DoCmdSave(AcObjectType.acForm, Me.FormName)
 	End Sub

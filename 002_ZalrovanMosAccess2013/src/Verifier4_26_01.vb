@@ -10,6 +10,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_26_01
 	Inherits AbstractAccessVerifier
 
+	Private Const FormName As String = "顧客入力"
+
 	''' <summary>
 	''' Expected position of each text box, built once on first read. X is Left and Y is Top.
 	''' Rows are 465 apart: 顧客ID is at 345, 氏名 at 345 + 465 = 810, and so on down to 性別 at 3600.

@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_27_01
 	Inherits AbstractAccessVerifier
 
+	Private Const FormName As String = "顧客入力"
+	Private Const PictureName As String = "背景.jpg"
+
 	Protected Overrides Sub SaveInner()
 		Me.WorkOfficeManager.DoCmdSave(AcObjectType.acForm, Me.FormName)
 	End Sub

@@ -9,6 +9,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_28_01
 	Inherits AbstractAccessVerifier
 
+	Private Const FormName As String = "ツアー別顧客検索"
+
 	Private Shared ReadOnly ControlsName As List(Of String) = New List(Of String)(
 	{
 		"コース名",

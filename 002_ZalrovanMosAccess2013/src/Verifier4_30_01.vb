@@ -7,6 +7,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_30_01
     Inherits AbstractAccessVerifier
 
+    Private Const FormName As String = "ツアー別顧客検索"
+    Private Const MeanRecordSource As String = "ツアー別顧客抽出"
+
     ''' <summary>
     ''' Nothing is saved, because the check below fails if the form is still open. The learner's
     ''' edit therefore has to be saved and closed already.

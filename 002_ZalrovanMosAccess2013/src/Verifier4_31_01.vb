@@ -8,6 +8,12 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_31_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "予約一覧"
+    Private Const MeanRecordSource As String = "予約一覧クエリ"
+    Private Const MeanGroupLevel1 As String = "コース名"
+    Private Const MeanGroupLevel2 As String = "出発日"
+    Private Const MeanGroupLevel3 As String = "都道府県"
+
     ''' <summary>
     ''' Saves the report through DoCmd before verifying. The open report is accepted here and is
     ''' read as it stands.

@@ -7,6 +7,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_32_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "予約一覧"
+    Private Const MeanBackColor As Integer = 15849925
+    Private Const MeanAlternateBackColor As Integer = 16777215
+
     ''' <summary>
     ''' Saves the report through DoCmd before verifying. An already open report is accepted and
     ''' checked as it stands.

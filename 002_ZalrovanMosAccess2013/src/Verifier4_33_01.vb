@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_33_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "予約一覧"
+    Private Const ControlName As String = "都道府県"
+    Private Const MeanBorderColor As Integer = 255
+
     ''' <summary>
     ''' True opts this checker into the mistake check that VerifyInnerMistake supplies.
     ''' </summary>

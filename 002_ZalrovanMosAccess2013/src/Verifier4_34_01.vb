@@ -8,6 +8,8 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_34_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "予約一覧"
+
     ''' <summary>
     ''' Nothing is saved, because the check below fails if the report is still open. The learner has
     ''' to save and close it first.

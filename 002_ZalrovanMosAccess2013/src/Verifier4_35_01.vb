@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_35_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "おすすめツアー一覧"
+    Private Const MeanControlSource As String = "出発日"
+
     Protected Overrides Sub SaveInner()
         WorkOfficeManager.DoCmdSave(Microsoft.Office.Interop.Access.AcObjectType.acReport, ReportName)
 

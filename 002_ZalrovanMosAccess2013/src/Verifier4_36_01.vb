@@ -8,6 +8,9 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_36_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "おすすめツアー一覧"
+    Private Const MeanRecordSource As String = "おすすめツアー抽出"
+
     Protected Overrides Sub SaveInner()
         Me.WorkOfficeManager.DoCmdSave(Access.AcObjectType.acReport, Me.ReportName)
     End Sub

@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_37_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "おすすめツアー一覧"
+    Private Const MeanForeColor As Integer = 255
+    Private Const MeanBackColor As Integer = 10092543
+
     Private Shared MeanTextBoxNames As List(Of String) = New List(Of String)({"コースID", "コース名"})
 
     ''' <summary>

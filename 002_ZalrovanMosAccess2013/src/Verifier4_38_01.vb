@@ -8,6 +8,10 @@ Imports Zalrovan.Mos.Core
 Public Class Verifier4_38_01
     Inherits AbstractAccessVerifier
 
+    Private Const ReportName As String = "おすすめツアー一覧"
+    Private Const MeanBeforeControlName As String = "コース名"
+    Private Const MeanControlName As String = "出発日"
+
     ''' <summary>
     ''' Nothing is saved, so the report is checked as stored.
     ''' </summary>
@@ -77,9 +81,9 @@ Public Class Verifier4_38_01
                                                End Function)
 
                         ' Example: MeanBeforeControlName at index 2 and MeanControlName at index 3
-                        ' gives 2 + 1 = 3, a pass.
+                        ' gives 2 + 1 = 3, a pass. A missing MeanBeforeControlName keeps -2 and never passes.
                         Dim beforeIndex As Integer = 0
-                        Dim backColorPre As Integer = 0
+                        Dim backColorPre As Integer = -2
                         Dim backColorCurrent As Integer = 0
                         For Each pair In sortedHeaderTexts
                             If Me.MeanBeforeControlName.Equals(pair.Key) Then

@@ -4,6 +4,8 @@ Imports System.IO
 Public Class Verifier4_39_01
     Inherits AbstractAccessVerifier
 
+    Private Const FileName As String = "予約一覧.pdf"
+
     Protected Overrides Sub SaveInner()
     End Sub
 

@@ -1,0 +1,58 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class AnswerForm
+    Inherits System.Windows.Forms.Form
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Windows フォーム デザイナーで必要です。
+    Private components As System.ComponentModel.IContainer
+
+    'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
+    'Windows フォーム デザイナーを使用して変更できます。  
+    'コード エディターを使って変更しないでください。
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.AnswerWebBrowser = New System.Windows.Forms.WebBrowser()
+        Me.SuspendLayout()
+        '
+        'AnswerWebBrowser
+        '
+        Me.AnswerWebBrowser.AllowWebBrowserDrop = False
+        Me.AnswerWebBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.AnswerWebBrowser.IsWebBrowserContextMenuEnabled = False
+        Me.AnswerWebBrowser.Location = New System.Drawing.Point(0, 0)
+        Me.AnswerWebBrowser.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.AnswerWebBrowser.Name = "AnswerWebBrowser"
+        Me.AnswerWebBrowser.Size = New System.Drawing.Size(784, 461)
+        Me.AnswerWebBrowser.TabIndex = 0
+        Me.AnswerWebBrowser.WebBrowserShortcutsEnabled = False
+        '
+        'AnswerForm
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(10.0!, 20.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(784, 461)
+        Me.Controls.Add(Me.AnswerWebBrowser)
+        Me.Font = New System.Drawing.Font("Meiryo UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Margin = New System.Windows.Forms.Padding(5)
+        Me.Name = "AnswerForm"
+        Me.MinimizeBox = False
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "解答"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents AnswerWebBrowser As System.Windows.Forms.WebBrowser
+End Class
