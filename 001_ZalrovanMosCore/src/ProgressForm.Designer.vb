@@ -23,7 +23,6 @@ Partial Class ProgressForm
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.ProgressLabel = New System.Windows.Forms.Label()
-        Me.ProgressBar = New System.Windows.Forms.ProgressBar()
         Me.SuspendLayout()
         '
         'ProgressLabel
@@ -31,20 +30,10 @@ Partial Class ProgressForm
         Me.ProgressLabel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ProgressLabel.Location = New System.Drawing.Point(10, 10)
         Me.ProgressLabel.Name = "ProgressLabel"
-        Me.ProgressLabel.Size = New System.Drawing.Size(380, 60)
+        Me.ProgressLabel.Size = New System.Drawing.Size(380, 80)
         Me.ProgressLabel.TabIndex = 0
         Me.ProgressLabel.Text = "しばらくお待ちください..."
         Me.ProgressLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        '
-        'ProgressBar
-        '
-        Me.ProgressBar.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.ProgressBar.Location = New System.Drawing.Point(10, 70)
-        Me.ProgressBar.MarqueeAnimationSpeed = 30
-        Me.ProgressBar.Name = "ProgressBar"
-        Me.ProgressBar.Size = New System.Drawing.Size(380, 20)
-        Me.ProgressBar.Style = System.Windows.Forms.ProgressBarStyle.Marquee
-        Me.ProgressBar.TabIndex = 1
         '
         'ProgressForm
         '
@@ -54,7 +43,6 @@ Partial Class ProgressForm
         Me.ClientSize = New System.Drawing.Size(400, 100)
         Me.ControlBox = False
         Me.Controls.Add(Me.ProgressLabel)
-        Me.Controls.Add(Me.ProgressBar)
         Me.Font = New System.Drawing.Font("Meiryo UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Margin = New System.Windows.Forms.Padding(5)
@@ -67,5 +55,4 @@ Partial Class ProgressForm
 
     End Sub
     Friend WithEvents ProgressLabel As System.Windows.Forms.Label
-    Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
 End Class
