@@ -2,7 +2,7 @@
 # Builds everything, runs the xunit tests under mono (in Xvfb) and prints 'N passed, N failed'.
 set -u
 cd "$(dirname "$0")/.."
-dotnet build Zalrovan.Mos.sln -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
+dotnet build Zalrovan.Mos.sln -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
 out=tests/Zalrovan.Mos.Tests/bin/Debug/net48
 gcc tests/host/testhost.c -o "$out/testhost" $(pkg-config --cflags --libs mono-2) || { echo "0 passed, 1 failed"; exit 1; }
 export MONO_IOMAP=all MONO_REGISTRY_PATH="$PWD/.registry/tests" HOME="$PWD/.registry/home"

@@ -76,9 +76,9 @@ Partial Class ReportPanel
         '
         'PointLabel
         '
-        Me.PointLabel.AutoEllipsis = True
+        Me.PointLabel.AutoSize = True
         Me.PointLabel.Font = New System.Drawing.Font("Meiryo UI", 16.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.PointLabel.Location = New System.Drawing.Point(20, 112)
+        Me.PointLabel.Location = New System.Drawing.Point(20, 114)
         Me.PointLabel.Name = "PointLabel"
         Me.PointLabel.Size = New System.Drawing.Size(300, 30)
         Me.PointLabel.TabIndex = 4
@@ -86,9 +86,9 @@ Partial Class ReportPanel
         '
         'SuccessLabel
         '
-        Me.SuccessLabel.AutoEllipsis = True
+        Me.SuccessLabel.AutoSize = True
         Me.SuccessLabel.Font = New System.Drawing.Font("Meiryo UI", 16.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.SuccessLabel.Location = New System.Drawing.Point(330, 112)
+        Me.SuccessLabel.Location = New System.Drawing.Point(330, 114)
         Me.SuccessLabel.Name = "SuccessLabel"
         Me.SuccessLabel.Size = New System.Drawing.Size(200, 30)
         Me.SuccessLabel.TabIndex = 5
