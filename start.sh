@@ -1,0 +1,11 @@
+#!/usr/bin/env bash
+# Starts the program as a user would: builds it, registers the Access stand-in in Mono's file registry under
+# .registry/app (never /etc), serves the stand-in update site on localhost, and runs the program under Xvfb.
+set -eu
+cd "$(dirname "$0")"
+dotnet build Zalrovan.Mos.sln -nologo -v q -clp:ErrorsOnly
+bash stubs/register-access.sh "$PWD/.registry/app"
+site=$(bash stubs/UpdateSite/serve.sh)
+trap 'kill $site' EXIT
+MONO_IOMAP=all MONO_REGISTRY_PATH="$PWD/.registry/app" xvfb-run -a -s "-screen 0 1280x900x24" \
+  mono 002_ZalrovanMosAccess2013/src/bin/Debug/net48/Zalrovan.Mos.Access2013.exe "$@"
