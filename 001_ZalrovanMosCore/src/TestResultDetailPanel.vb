@@ -52,6 +52,10 @@ Public Class TestResultDetailPanel
         other.ForeColor = Color.FromArgb(64, 64, 64)
     End Sub
 
+    Private Sub TestResultDetailPanel_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Me.SelectTab(True)
+    End Sub
+
     Private Sub ResultReportTabLabel_Click(sender As Object, e As EventArgs) Handles ResultReportTabLabel.Click
         Me.SelectTab(True)
     End Sub

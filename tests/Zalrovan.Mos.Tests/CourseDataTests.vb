@@ -39,6 +39,19 @@ Public Class CourseDataTests
     End Sub
 
     <Fact>
+    Public Sub EveryResourceKeyTheCoreReadsIsPresent()
+        Dim manager As New Resources.ResourceManager("Zalrovan.Mos.Access2013.Resources", GetType(StartupWorkerAll).Assembly)
+        Dim keys = [Enum].GetNames(GetType(ResourceNames)).Concat([Enum].GetNames(GetType(MessageTypes))).Concat(
+            {"CourseApplicationExtension", "CourseName", "SuccessPoint", "FullPoint", "RealModeTimeLimit", "MovieFileNameFormat", "BaseColorName", "ResourcesForm_Text", "ResultImageForm_Text"})
+        For Each key In keys
+            Assert.False(String.IsNullOrEmpty(manager.GetString(key)), key)
+        Next
+        Assert.Equal(".accdb", manager.GetString("CourseApplicationExtension"))
+        Assert.NotNull(manager.GetObject("MosIcon"))
+        Assert.NotNull(manager.GetObject("Title"))
+    End Sub
+
+    <Fact>
     Public Sub StoredResultLoadsBackWithItsDetails()
         Using ds = DataSetUtility.GetDataSet()
             Dim question = ds.Question.First()
