@@ -164,6 +164,15 @@ Public Class CommandForm
         RaiseEvent TileClicked(Me, EventArgs.Empty)
     End Sub
 
+    ''' <summary>
+    ''' 資料ウィンドウと、そこから開いたファイルのプログラムをこのフォームと一緒に閉じます(Mono は所有フォームを破棄しません)。
+    ''' </summary>
+    Private Sub CommandForm_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If _resourcesForm Is Nothing Then Return
+        _resourcesForm.CloseAllProcess()
+        _resourcesForm.Dispose()
+    End Sub
+
 #End Region
 
     Public Event AbortTestClicked(sender As Object, e As EventArgs)

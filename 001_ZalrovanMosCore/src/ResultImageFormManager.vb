@@ -66,7 +66,8 @@ Public Class ResultImageFormManager
 
     Public Sub CloseAll()
         For Each f As ResultImageForm In _forms.Values
-            f.Close()
+            ' Close would only hide the form (ResultImageForm cancels UserClosing), so it is disposed.
+            f.Dispose()
         Next
         ' Cleared after the loop, because removing entries while looping over Values would throw.
         _forms.Clear()

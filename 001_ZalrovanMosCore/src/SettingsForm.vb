@@ -25,6 +25,8 @@ Public Class SettingsForm
         SettingUtility.Instance.UserName = Me.UserNameTextBox.Text
         ' 保存先は変えた時だけ設定します(設定すると成績データが移動されるため)。
         If Not String.Equals(_firstFolder, Me.ResultDataFolderTextBox.Text) Then
+            ' 未設定なら先に今のフォルダを設定します(移動は設定済みの保存先からだけ行われるため)。
+            If String.IsNullOrWhiteSpace(SettingUtility.Instance.ResultDatSavePath) Then SettingUtility.Instance.ResultDatSavePath = _firstFolder
             SettingUtility.Instance.ResultDatSavePath = Me.ResultDataFolderTextBox.Text
         End If
     End Sub

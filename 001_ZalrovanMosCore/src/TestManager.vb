@@ -757,6 +757,7 @@ Public Class TestManager
 
         Application.DoEvents()
         AnswerForm.Instance.Hide()
+        ResultImageFormManager.Instance.CloseAll()
         Application.DoEvents()
         ' The dummy owner is disposed here; ShowWindows creates a new one next time.
         _dummyMainForm.Close()
@@ -764,6 +765,9 @@ Public Class TestManager
         Application.DoEvents()
         _instructions.Hide()
         Application.DoEvents()
+        ' The owned forms go with their owner (Mono destroys their windows but not the forms), so ShowWindows makes new ones.
+        _command.Dispose()
+        _instructions.Dispose()
 
         Return True
     End Function
@@ -851,6 +855,8 @@ Public Class TestManager
             commandRelativeLocation.Offset(screenBounds.Location)
             Dim instructionRelativeLocation As New Point(0, officeSize.Height - 1)
             instructionRelativeLocation.Offset(screenBounds.Location)
+            ' The sample images take the right half beside the instructions.
+            If isNeedResultImageForm Then instructionSize.Width \= 2
             Dim resultImageRelativeLocation As New Point(instructionSize.Width, officeSize.Height - 1)
             resultImageRelativeLocation.Offset(screenBounds.Location)
 
@@ -874,6 +880,7 @@ Public Class TestManager
             If isNeedResultImageForm Then
                 Dim testRow = _currentTestContent.CurrentQuestion.TestRow
                 Dim imageFiles As List(Of IO.FileInfo) = FileUtility.GetResultImageFiles(testRow)
+                ResultImageFormManager.Instance.OpenAll(imageFiles, resultImageRelativeLocation, instructionSize)
             End If
 
             _command.CourseName = AssemblyUtility.GetCourseName()
@@ -906,6 +913,7 @@ Public Class TestManager
         If _dummyMainForm Is Nothing OrElse _dummyMainForm.IsDisposed = True Then
             _dummyMainForm = NewDummyMainForm()
         End If
+        If isNeedResultImageForm Then ResultImageFormManager.Instance.ParentForm = _dummyMainForm
 
         ' Officeのモーダルダイアログ上に表示するために_dummyMainFormを親としてコマンドフォームを表示する
         If _command.CanFocus = False Then
