@@ -5,6 +5,11 @@ set -eu
 cd "$(dirname "$0")"
 dotnet build Zalrovan.Mos.sln -nologo -v q -clp:ErrorsOnly
 bash stubs/register-access.sh "$PWD/.registry/app"
+# The print preview needs a printer queue: where Debian's cups and printer-driver-cups-pdf are installed, a PDF queue.
+if command -v lpadmin >/dev/null && [ -f /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd ]; then
+  pgrep -x cupsd >/dev/null || cupsd
+  lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd && lpadmin -d PDF
+fi
 site=$(bash stubs/UpdateSite/serve.sh)
 trap 'kill $site' EXIT
 MONO_IOMAP=all MONO_REGISTRY_PATH="$PWD/.registry/app" xvfb-run -a -s "-screen 0 1280x900x24" \

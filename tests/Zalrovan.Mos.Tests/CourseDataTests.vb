@@ -15,6 +15,7 @@ Public Class CourseDataTests
                 Dim tasks = q.GetQuestionTaskRows()
                 Assert.Single(tasks)
                 Assert.Equal(1, tasks(0).Number)
+                Assert.Equal(QuestionTaskLevel.Level1, tasks(0).ContentsLevel)
                 Assert.False(String.IsNullOrWhiteSpace(tasks(0).Contents))
             Next
         End Using
