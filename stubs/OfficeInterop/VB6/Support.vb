@@ -1,7 +1,5 @@
 ' Stand-in for Microsoft.VisualBasic.Compatibility.VB6.Support (the VB6 compatibility library, which has
 ' no runtime copy here). Only the pixel-to-twip conversions the code calls.
-Imports System.Drawing
-
 Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public NotInheritable Class Support
