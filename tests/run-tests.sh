@@ -7,6 +7,8 @@ out=tests/Zalrovan.Mos.Tests/bin/Debug/net48
 gcc tests/host/testhost.c -o "$out/testhost" $(pkg-config --cflags --libs mono-2) || { echo "0 passed, 1 failed"; exit 1; }
 export MONO_IOMAP=all MONO_REGISTRY_PATH="$PWD/.registry/tests" HOME="$PWD/.registry/home"
 rm -rf "$MONO_REGISTRY_PATH" "$HOME"; mkdir -p "$MONO_REGISTRY_PATH" "$HOME"
+# Access 2013 looks installed to the program, as after an install (the stand-in's ProgID and .accdb association).
+bash stubs/register-access.sh "$MONO_REGISTRY_PATH"
 # The program's exe is made the entry assembly (as when it runs), then the console runner runs the tests.
 (cd "$out" && xvfb-run -a ./testhost Zalrovan.Mos.Access2013.exe Zalrovan.Mos.Access2013.My MySettings get_Default \
   runner/xunit.console.exe Zalrovan.Mos.Tests.dll -noshadow -noappdomain -parallel none) | tee /tmp/zalrovan-tests.log

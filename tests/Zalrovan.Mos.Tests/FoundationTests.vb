@@ -57,6 +57,13 @@ Public Class FoundationTests
     End Sub
 
     <Fact>
+    Public Sub AccessRegisteredByItsInstallIsFoundAsAccess2013()
+        ' The test run registers the stand-in as an install does: ProgID and a .accdb program of file version 15.
+        Assert.True(Access15Manager.Instance.IsInstalledApplication)
+        Assert.False(Access15Manager.Instance.IsInstalled2016Application)
+    End Sub
+
+    <Fact>
     Public Sub SettingsWorkerAppliesTheExamValueAndGivesTheLearnersBack()
         Const key As String = "Software\Microsoft\Office\15.0\Access\Security"
         Using k = Registry.CurrentUser.CreateSubKey(key)
