@@ -7,7 +7,7 @@ Imports Zalrovan.Mos.Core
 ''' </summary>
 Public Class TaskGradingTests
 
-    Private Shared Function Grade(sort As Integer, number As Integer, edit As Action(Of XElement)) As Boolean
+    Friend Shared Function Grade(sort As Integer, number As Integer, edit As Action(Of XElement)) As Boolean
         Using ds = DataSetUtility.GetDataSet()
             Dim q = ds.Question.Single(Function(r) r.TestRow.Sort = sort AndAlso r.Number = number)
             Dim file = FileUtility.CopyToMyDocument(FileUtility.GetQuestionFileInfo(q))
@@ -28,7 +28,7 @@ Public Class TaskGradingTests
         End Using
     End Function
 
-    Private Shared Function Named(root As XElement, kind As String, name As String) As XElement
+    Friend Shared Function Named(root As XElement, kind As String, name As String) As XElement
         Return root.Elements(kind).Single(Function(e) e.@Name = name)
     End Function
 
