@@ -24,6 +24,8 @@ Public Class AnswerForm
         Set(value As MosDataSet.QuestionRow)
             _dataSource = value
             Me.Text = String.Format("解答 - 問題 {0}", value.Number)
+            ' Mono's WebBrowser has no navigation until its window exists: the handle is made before Navigate.
+            If Not Me.IsHandleCreated Then Me.CreateHandle()
             Me.AnswerWebBrowser.Navigate(FileUtility.GetAnswerMethodFileInfo().FullName)
         End Set
     End Property
