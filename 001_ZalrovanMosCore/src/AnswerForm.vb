@@ -24,8 +24,11 @@ Public Class AnswerForm
         Set(value As MosDataSet.QuestionRow)
             _dataSource = value
             Me.Text = String.Format("解答 - 問題 {0}", value.Number)
-            ' Mono's WebBrowser has no navigation until its window exists: the handle is made before Navigate.
-            If Not Me.IsHandleCreated Then Me.CreateHandle()
+            ' Under Mono, disposing any WebBrowser (TestManager disposes the instructions' at the end of each question)
+            ' leaves every other one without navigation: this shared form takes a new browser each time it is bound.
+            Me.AnswerWebBrowser.Dispose()
+            Me.AnswerWebBrowser = New WebBrowser With {.Dock = DockStyle.Fill, .AllowWebBrowserDrop = False, .IsWebBrowserContextMenuEnabled = False, .WebBrowserShortcutsEnabled = False}
+            Me.Controls.Add(Me.AnswerWebBrowser)
             Me.AnswerWebBrowser.Navigate(FileUtility.GetAnswerMethodFileInfo().FullName)
         End Set
     End Property

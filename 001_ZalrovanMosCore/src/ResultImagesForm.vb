@@ -10,8 +10,6 @@ Public Class ResultImagesForm
         End Get
         Set(value As String)
             _navigationUrl = value
-            ' Mono's WebBrowser has no navigation until its window exists: the handle is made before Navigate.
-            If Not Me.IsHandleCreated Then Me.CreateHandle()
             Me.ResultImagesWebBrowser.Navigate(value)
         End Set
     End Property

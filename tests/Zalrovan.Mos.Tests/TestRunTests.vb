@@ -34,6 +34,17 @@ Public Class TestRunTests
     End Sub
 
     <Fact>
+    Public Sub AnswerWindowNavigatesAfterTheQuestionEnds()
+        Using ds = DataSetUtility.GetDataSet()
+            Dim content = New TestContent(TestMode.Practice, ds.Test.Single(Function(t) t.Sort = 1), ds.Genre.First(), ds)
+            Start(ds, content, "/Q", "1")
+            Invoke("AbortTest")
+            AnswerForm.Instance.DataSource = content.CurrentQuestion
+            Assert.Equal("解答 - 問題 1", AnswerForm.Instance.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RealModeGradesTheLFileAndStoresItsScore()
         ' A relative path: one that starts with "/" is taken for another switch.
         Dim answer = New FileInfo("Test1-answer.accdb")
