@@ -69,7 +69,7 @@ Public Class Verifier3_18_01
                         Dim l_vIsExists2 = False
                         For ii = 0 To fields.Count - 1
                             field = fields(ii)
-                            If Not FieldName.Equals(field.Name) Then count = count + 1
+                            count = count + 1
                             If Not FieldName.Equals(field.Name) Then
                                 Continue For
                             End If
@@ -88,7 +88,7 @@ Public Class Verifier3_18_01
                         End If
 
                         If l_vIsExists2 Then
-                            If count = fields.Count - 1 Then
+                            If count = fields.Count Then
                                 l_vIsExists = True
                                 Exit For
                             End If

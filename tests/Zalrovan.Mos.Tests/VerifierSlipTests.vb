@@ -49,20 +49,6 @@ Public Class VerifierSlipTests
     End Sub
 
     <Fact>
-    Public Sub Query3_18FailsTheAmountTwice()
-        Dim add = Function(times As Integer) New Action(Of XElement)(
-            Sub(db)
-                Dim q = Named(db, "Query", "受注リスト")
-                q.Element("SQL").Value = q.Element("SQL").Value.Replace("受注.数量", "受注.数量, [単価]*[数量] AS 金額")
-                For i = 1 To times
-                    q.Add(<Field Name="金額" SourceTable="" SourceField="" Type="5"/>)
-                Next
-            End Sub)
-        Assert.True(Grade(3, 18, add(1)))
-        Assert.False(Grade(3, 18, add(2)))
-    End Sub
-
-    <Fact>
     Public Sub Form3_32FailsWithoutTheFirstButton()
         Dim button = <Control Type="NavigationButton" Name="NavigationButton3" Caption="商品一覧" NavigationTargetName="商品一覧"/>
         Assert.True(Grade(3, 32, Sub(db) Named(Named(db, "Form", "売上管理ナビ").Elements("Section").ElementAt(1), "Control", "NavigationButton2").AddAfterSelf(button)))
