@@ -22,9 +22,6 @@ Public Class Verifier2_38_01
                 _MeanOtherLabelForeColors.Add(AcSection.acDetail, 9724180)
                 _MeanOtherLabelForeColors.Add(AcSection.acHeader, 9724180)
                 _MeanOtherLabelForeColors.Add(AcSection.acPageHeader, 8355711)
-                _MeanOtherLabelForeColors.Add(AcSection.acPageFooter, 8355711)
-                _MeanOtherLabelForeColors.Add(AcSection.acFooter, 8355711)
-                _MeanOtherLabelForeColors.Add(AcSection.acGroupLevel1Header, 8355711)
             End If
             Return _MeanOtherLabelForeColors
         End Get
@@ -37,7 +34,6 @@ Public Class Verifier2_38_01
                 _MeanOtherTextBoxForeColors = New Dictionary(Of AcSection, Integer)
                 _MeanOtherTextBoxForeColors.Add(AcSection.acDetail, 4210752)
                 _MeanOtherTextBoxForeColors.Add(AcSection.acHeader, 9724180)
-                _MeanOtherTextBoxForeColors.Add(AcSection.acPageHeader, 4210752)
                 _MeanOtherTextBoxForeColors.Add(AcSection.acFooter, 4210752)
                 _MeanOtherTextBoxForeColors.Add(AcSection.acPageFooter, 4210752)
                 ' Other text boxes in the group level 1 header must already carry the same colour

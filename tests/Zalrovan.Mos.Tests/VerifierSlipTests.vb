@@ -29,11 +29,15 @@ Public Class VerifierSlipTests
 
     <Fact>
     Public Sub Report2_38PassesTheRightColours()
-        Assert.True(Grade(2, 38, Sub(db)
-                                     For Each c In ClosedSection(db, "都道府県別リスト", 5).Elements("Control").Take(2)
-                                         c.SetAttributeValue("ForeColor", "255")
-                                     Next
-                                 End Sub))
+        ' The 都道府県 label red, and its text box red (right) or blue (wrong).
+        Dim colour = Function(textBox As String) New Action(Of XElement)(
+            Sub(db)
+                Dim header = ClosedSection(db, "都道府県別リスト", 5)
+                Named(header, "Control", "都道府県_見出し").SetAttributeValue("ForeColor", "255")
+                Named(header, "Control", "都道府県見出し").SetAttributeValue("ForeColor", textBox)
+            End Sub)
+        Assert.True(Grade(2, 38, colour("255")))
+        Assert.False(Grade(2, 38, colour("16711680")))
     End Sub
 
     <Fact>
