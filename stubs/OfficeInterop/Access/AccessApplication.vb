@@ -281,17 +281,6 @@ Namespace Microsoft.Office.Interop.Access
             If e Is Nothing Then Throw Store.NotFound("オプション名が正しくありません: " & OptionName, 2091)
             Return Typed(e.@Value)
         End Function
-
-        Public Sub SetOption(OptionName As String, Setting As Object)
-            Dim s = OpenStore()
-            Dim e = s.Find("Option", OptionName)
-            If e Is Nothing Then
-                e = New XElement("Option", New XAttribute("Name", OptionName))
-                s.Root.AddFirst(e)
-            End If
-            SetValue(e, "Value", Setting)
-            s.Save()
-        End Sub
     End Class
 
     Public Class DoCmd

@@ -393,20 +393,10 @@ Namespace Microsoft.Office.Interop.Access
                 Case "CheckBox" : Return New CheckBox(s, e)
                 Case "SubForm" : Return New SubForm(s, e)
                 Case "Image" : Return New Image(s, e)
-                Case "CommandButton" : Return New CommandButton(s, e)
                 Case "Line" : Return New Line(s, e)
                 Case "Rectangle" : Return New Rectangle(s, e)
-                Case "OptionGroup" : Return New OptionGroup(s, e)
-                Case "OptionButton" : Return New OptionButton(s, e)
-                Case "ToggleButton" : Return New ToggleButton(s, e)
                 Case "NavigationControl" : Return New NavigationControl(s, e)
                 Case "NavigationButton" : Return New NavigationButton(s, e)
-                Case "TabControl" : Return New TabControl(s, e)
-                Case "Page" : Return New Page(s, e)
-                Case "Attachment" : Return New Attachment(s, e)
-                Case "BoundObjectFrame" : Return New BoundObjectFrame(s, e)
-                Case "ObjectFrame" : Return New ObjectFrame(s, e)
-                Case "PageBreak" : Return New PageBreak(s, e)
                 Case Else : Return New Control(s, e)
             End Select
         End Function
@@ -606,11 +596,6 @@ Namespace Microsoft.Office.Interop.Access
             MyBase.New(s, e)
         End Sub
     End Class
-    Public Class CommandButton : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
     Public Class Line : Inherits Control
         Friend Sub New(s As Store, e As XElement)
             MyBase.New(s, e)
@@ -621,57 +606,12 @@ Namespace Microsoft.Office.Interop.Access
             MyBase.New(s, e)
         End Sub
     End Class
-    Public Class OptionGroup : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
-    Public Class OptionButton : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
-    Public Class ToggleButton : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
     Public Class NavigationControl : Inherits Control
         Friend Sub New(s As Store, e As XElement)
             MyBase.New(s, e)
         End Sub
     End Class
     Public Class NavigationButton : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
-    Public Class TabControl : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
-    Public Class Page : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
-    Public Class Attachment : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
-    Public Class BoundObjectFrame : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
-    Public Class ObjectFrame : Inherits Control
-        Friend Sub New(s As Store, e As XElement)
-            MyBase.New(s, e)
-        End Sub
-    End Class
-    Public Class PageBreak : Inherits Control
         Friend Sub New(s As Store, e As XElement)
             MyBase.New(s, e)
         End Sub
@@ -753,24 +693,6 @@ Namespace Microsoft.Office.Interop.Access
             End Get
             Set(value As Boolean)
                 SetAttr("SortOrder", value)
-            End Set
-        End Property
-
-        Public Property GroupHeader As Boolean
-            Get
-                Return GetBool("GroupHeader")
-            End Get
-            Set(value As Boolean)
-                SetAttr("GroupHeader", value)
-            End Set
-        End Property
-
-        Public Property GroupFooter As Boolean
-            Get
-                Return GetBool("GroupFooter")
-            End Get
-            Set(value As Boolean)
-                SetAttr("GroupFooter", value)
             End Set
         End Property
     End Class

@@ -76,14 +76,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
                 Return New Properties(Store, Element)
             End Get
         End Property
-
-        ''' <summary>A new property, not yet part of any object until Properties.Append.</summary>
-        Public Function CreateProperty(Optional Name As Object = Nothing, Optional Type As Object = Nothing, Optional Value As Object = Nothing, Optional DDL As Object = Nothing) As [Property]
-            Dim e As New XElement("Property", New XAttribute("Name", CStr(Name)))
-            If Type IsNot Nothing Then e.SetAttributeValue("Type", CInt(Type))
-            If Value IsNot Nothing Then SetValue(e, "Value", Value)
-            Return New [Property](Store, e, Nothing)
-        End Function
     End Class
 
     ''' <summary>A collection of DAO objects: by 0-based position or by name, and For Each.</summary>
@@ -352,16 +344,12 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End Set
         End Property
 
-        ''' <summary>Recordset fields: the value in the current (or edited) record; DBNull for Null.</summary>
-        Public Property Value As Object
+        ''' <summary>Recordset fields: the value in the current record; DBNull for Null.</summary>
+        Public ReadOnly Property Value As Object
             Get
                 If _recordset Is Nothing Then Throw Store.NotFound("この操作はこのオブジェクトでは無効です。", 3219)
                 Return _recordset.GetValue(_ordinal)
             End Get
-            Set(value As Object)
-                If _recordset Is Nothing Then Throw Store.NotFound("この操作はこのオブジェクトでは無効です。", 3219)
-                _recordset.SetValue(_ordinal, value)
-            End Set
         End Property
 
         Public ReadOnly Property OrdinalPosition As Integer
@@ -571,16 +559,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
                 Return list(CInt(Index))
             End Get
         End Property
-
-        ''' <summary>Adds a property made by CreateProperty to this object and saves the file.</summary>
-        Public Sub Append(Object_ As Object)
-            Dim p = DirectCast(Object_, [Property])
-            If _owner.Elements("Property").Any(Function(e) e.@Name = p.Name) Then Throw Store.NotFound("同じ名前のプロパティが既にあります: " & p.Name, 3367)
-            Dim last = _owner.Elements("Property").LastOrDefault()
-            Dim copy As New XElement(p.Element)
-            If last IsNot Nothing Then last.AddAfterSelf(copy) Else _owner.AddFirst(copy)
-            _store.Save()
-        End Sub
 
         Public Sub Delete(Name As String)
             Dim e = _owner.Elements("Property").FirstOrDefault(Function(x) x.@Name = Name)

@@ -1,7 +1,7 @@
 ' Stand-in for the DAO Recordset of Access 2013 (Microsoft.Office.Interop.Access.Dao): there is no Office on this
-' machine. A recordset walks the <Row> elements of a table in the database file; FindFirst/FindNext evaluate the
-' criteria text (comparisons, AND/OR/NOT, LIKE with * ? #, IsNumeric, IsNull, 'text', #date# and number literals,
-' [bracketed] and table.field names); AddNew/Edit/Update/Delete write the rows back to the file.
+' machine. A recordset walks the <Row> elements of a table in the database file; FindFirst evaluates the criteria
+' text (comparisons, AND/OR/NOT, LIKE with * ? #, IsNumeric, IsNull, 'text', #date# and number literals, [bracketed]
+' and table.field names).
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports Microsoft.Office.Interop.Access
@@ -10,16 +10,12 @@ Namespace Microsoft.Office.Interop.Access.Dao
 
     Public Class Recordset
         Private ReadOnly _store As Store
-        Private ReadOnly _table As XElement
         Private ReadOnly _fieldElements As List(Of XElement)
         Private ReadOnly _rows As List(Of XElement)
         Private _position As Integer
-        Private _buffer As Object()
-        Private _adding As Boolean
 
         Friend Sub New(s As Store, table As XElement)
             _store = s
-            _table = table
             _fieldElements = table.Elements("Field").ToList()
             _rows = table.Elements("Row").ToList()
         End Sub
@@ -50,22 +46,9 @@ Namespace Microsoft.Office.Interop.Access.Dao
 
         Public Property NoMatch As Boolean
 
-        Public Sub MoveFirst()
-            _position = 0
-        End Sub
-
-        Public Sub MoveLast()
-            _position = _rows.Count - 1
-        End Sub
-
         Public Sub MoveNext()
             If EOF Then Throw Store.NotFound("カレント レコードがありません。", 3021)
             _position += 1
-        End Sub
-
-        Public Sub MovePrevious()
-            If BOF Then Throw Store.NotFound("カレント レコードがありません。", 3021)
-            _position -= 1
         End Sub
 
         Public Sub Close()
@@ -73,10 +56,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
 
         Public Sub FindFirst(Criteria As String)
             Find(Criteria, 0)
-        End Sub
-
-        Public Sub FindNext(Criteria As String)
-            Find(Criteria, _position + 1)
         End Sub
 
         Private Sub Find(criteria As String, start As Integer)
@@ -119,62 +98,9 @@ Namespace Microsoft.Office.Interop.Access.Dao
         End Function
 
         Friend Function GetValue(field As Integer) As Object
-            If _buffer IsNot Nothing Then Return _buffer(field)
             If EOF OrElse BOF Then Throw Store.NotFound("カレント レコードがありません。", 3021)
             Return ValueOf(_position, field)
         End Function
-
-        Friend Sub SetValue(field As Integer, value As Object)
-            If _buffer Is Nothing Then Throw Store.NotFound("AddNew または Edit が実行されていません。", 3020)
-            _buffer(field) = value
-        End Sub
-
-        Public Sub AddNew()
-            _buffer = Enumerable.Repeat(Of Object)(DBNull.Value, _fieldElements.Count).ToArray()
-            For i = 0 To _fieldElements.Count - 1
-                ' AutoNumber: one more than the largest so far.
-                If (Int(_fieldElements(i), "Attributes") And FieldAttributeEnum.dbAutoIncrField) <> 0 Then
-                    Dim f = i
-                    _buffer(i) = Enumerable.Range(0, _rows.Count).Select(Function(r) ValueOf(r, f)).
-                        Where(Function(x) Not TypeOf x Is DBNull).Select(Function(x) CInt(x)).DefaultIfEmpty(0).Max() + 1
-                End If
-            Next
-            _adding = True
-        End Sub
-
-        Public Sub Edit()
-            If EOF OrElse BOF Then Throw Store.NotFound("カレント レコードがありません。", 3021)
-            _buffer = Enumerable.Range(0, _fieldElements.Count).Select(Function(f) ValueOf(_position, f)).ToArray()
-            _adding = False
-        End Sub
-
-        Public Sub CancelUpdate()
-            _buffer = Nothing
-        End Sub
-
-        ''' <summary>Writes the added or edited record to the file.</summary>
-        Public Sub Update(Optional UpdateType As Integer = 1, Optional Force As Boolean = False)
-            If _buffer Is Nothing Then Throw Store.NotFound("AddNew または Edit が実行されていません。", 3020)
-            Dim row As New XElement("Row", _buffer.Select(Function(v) If(v Is Nothing OrElse TypeOf v Is DBNull,
-                New XElement("V", New XAttribute("Null", "True")), New XElement("V", ToText(v)))))
-            If _adding Then
-                Dim last = If(_rows.LastOrDefault(), _table.Elements().LastOrDefault())
-                If last Is Nothing Then _table.Add(row) Else last.AddAfterSelf(row)
-                _rows.Add(row)
-            Else
-                _rows(_position).ReplaceWith(row)
-                _rows(_position) = row
-            End If
-            _buffer = Nothing
-            _store.Save()
-        End Sub
-
-        Public Sub Delete()
-            If EOF OrElse BOF Then Throw Store.NotFound("カレント レコードがありません。", 3021)
-            _rows(_position).Remove()
-            _rows.RemoveAt(_position)
-            _store.Save()
-        End Sub
 
         Private Shared Function IsTrue(v As Object) As Boolean
             Return TypeOf v Is Boolean AndAlso CBool(v)
