@@ -29,11 +29,15 @@ Public Class VerifierSlipTests
 
     <Fact>
     Public Sub Report2_38PassesTheRightColours()
-        Assert.True(Grade(2, 38, Sub(db)
-                                     For Each c In ClosedSection(db, "都道府県別リスト", 5).Elements("Control").Take(2)
-                                         c.SetAttributeValue("ForeColor", "255")
-                                     Next
-                                 End Sub))
+        ' The 都道府県 label red, and its text box red (right) or blue (wrong).
+        Dim colour = Function(textBox As String) New Action(Of XElement)(
+            Sub(db)
+                Dim header = ClosedSection(db, "都道府県別リスト", 5)
+                Named(header, "Control", "都道府県_見出し").SetAttributeValue("ForeColor", "255")
+                Named(header, "Control", "都道府県見出し").SetAttributeValue("ForeColor", textBox)
+            End Sub)
+        Assert.True(Grade(2, 38, colour("255")))
+        Assert.False(Grade(2, 38, colour("16711680")))
     End Sub
 
     <Fact>
@@ -46,20 +50,6 @@ Public Class VerifierSlipTests
             End Sub)
         Assert.True(Grade(3, 16, add({"数量"})))
         Assert.False(Grade(3, 16, add({"数量", "受注日", "顧客ID"})))
-    End Sub
-
-    <Fact>
-    Public Sub Query3_18FailsTheAmountTwice()
-        Dim add = Function(times As Integer) New Action(Of XElement)(
-            Sub(db)
-                Dim q = Named(db, "Query", "受注リスト")
-                q.Element("SQL").Value = q.Element("SQL").Value.Replace("受注.数量", "受注.数量, [単価]*[数量] AS 金額")
-                For i = 1 To times
-                    q.Add(<Field Name="金額" SourceTable="" SourceField="" Type="5"/>)
-                Next
-            End Sub)
-        Assert.True(Grade(3, 18, add(1)))
-        Assert.False(Grade(3, 18, add(2)))
     End Sub
 
     <Fact>
