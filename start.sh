@@ -6,9 +6,13 @@ cd "$(dirname "$0")"
 dotnet build Zalrovan.Mos.sln -nologo -v q -clp:ErrorsOnly
 bash stubs/register-access.sh "$PWD/.registry/app"
 # The print preview needs a printer queue: where Debian's cups and printer-driver-cups-pdf are installed, a PDF queue.
+# Its PPD is a copy whose B5 (JIS) is 516.5x729 points: Mono lists that as PaperKind.B5 (RawKind 13) and the stock
+# 518x727 as a custom size, and tasks 1_35 and 3_28 look B5 up by RawKind in the default printer's list.
 if command -v lpadmin >/dev/null && [ -f /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd ]; then
   pgrep -x cupsd >/dev/null || cupsd
-  lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd && lpadmin -d PDF
+  sed 's|^\*PaperDimension JISB5/B5 (JIS): "518 727"|*PaperDimension JISB5/B5 (JIS): "516.5 729"|' \
+    /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd >.registry/CUPS-PDF_opt.ppd
+  lpadmin -p PDF -v cups-pdf:/ -E -P .registry/CUPS-PDF_opt.ppd && lpadmin -d PDF
 fi
 site=$(bash stubs/UpdateSite/serve.sh)
 trap 'kill $site' EXIT
