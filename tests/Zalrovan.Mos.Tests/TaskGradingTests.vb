@@ -67,4 +67,14 @@ Public Class TaskGradingTests
                                                   <Field Name="会議室NO" ForeignName="会議室NO"/>
                                               </Relation>)))
     End Sub
+
+    <Fact>
+    Public Sub NewDatabaseTaskGradesTheExclusiveOpen()
+        Dim switchTo = Function(exclusive As String) Grade(4, 1, Sub(db)
+                                                                    File.WriteAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "ツアー管理.accdb"), "<Database/>")
+                                                                    db.Add(<OpenDatabase Path="ツアー管理.accdb" Exclusive=<%= exclusive %>/>)
+                                                                End Sub)
+        Assert.False(switchTo("False"))
+        Assert.True(switchTo("True"))
+    End Sub
 End Class

@@ -87,8 +87,24 @@ Namespace Microsoft.Office.Interop.Access
             End Get
         End Property
 
+        ''' <summary>The files of databases open exclusively, each held with read sharing only until it is closed.</summary>
+        Private Shared ReadOnly Held As New Dictionary(Of String, FileStream)
+
+        Public Shared Sub Hold(path As String, take As Boolean)
+            Dim fs As FileStream = Nothing
+            If Held.TryGetValue(path, fs) Then
+                fs.Dispose()
+                Held.Remove(path)
+            End If
+            If take Then Held(path) = New FileStream(path, FileMode.Open, FileAccess.Read, FileShare.Read)
+        End Sub
+
         Public Sub Save()
+            ' Mono empties a file on FileMode.Create before it finds the file held, so a held file is let go to be written.
+            Dim wasHeld = Held.ContainsKey(Path)
+            Hold(Path, False)
             Doc.Save(Path)
+            If wasHeld Then Hold(Path, True)
         End Sub
 
         ''' <summary>The child of the root with this element name and Name attribute, or Nothing.</summary>
@@ -197,9 +213,18 @@ Namespace Microsoft.Office.Interop.Access
             End Get
         End Property
 
+        ''' <summary>The open database as its file holds it now. An OpenDatabase element written into it is File > Open:
+        ''' it is removed, this database closed and the one it names (a path from this file's folder) opened.</summary>
         Friend Function OpenStore() As Store
             If _path Is Nothing Then Throw Store.NotFound("データベースが開かれていません。", 2467)
-            Return Store.Open(_path)
+            Dim s = Store.Open(_path)
+            Dim other = s.Root.Element("OpenDatabase")
+            If other Is Nothing Then Return s
+            other.Remove()
+            s.Save()
+            CloseCurrentDatabase()
+            OpenCurrentDatabase(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(s.Path), other.@Path), Bool(other, "Exclusive"))
+            Return OpenStore()
         End Function
 
         Friend ReadOnly Property FilePath As String
@@ -211,12 +236,14 @@ Namespace Microsoft.Office.Interop.Access
         Public Sub OpenCurrentDatabase(filepath As String, Optional Exclusive As Boolean = False, Optional bstrPassword As String = "")
             If Not File.Exists(filepath) Then Throw New COMException("ファイルが見つかりません: " & filepath, &H800A03EC)
             _path = System.IO.Path.GetFullPath(filepath)
+            Store.Hold(_path, Exclusive)
             CloseAllObjects()
         End Sub
 
         Public Sub CloseCurrentDatabase()
             If _path Is Nothing Then Return
             CloseAllObjects()
+            Store.Hold(_path, False)
             _path = Nothing
         End Sub
 
