@@ -154,7 +154,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End Get
         End Property
 
-        ''' <summary>Nothing is held open between reads, so closing has nothing to release.</summary>
+        ''' <summary>Only the Application holds its file (while open exclusively), so closing has nothing to release.</summary>
         Public Sub Close()
         End Sub
 
