@@ -55,12 +55,8 @@ Namespace Microsoft.Office.Interop.Access.Dao
         End Sub
 
         Public Sub FindFirst(Criteria As String)
-            Find(Criteria, 0)
-        End Sub
-
-        Private Sub Find(criteria As String, start As Integer)
-            Dim expr = New CriteriaParser(criteria).Parse()
-            For i = start To _rows.Count - 1
+            Dim expr = New CriteriaParser(Criteria).Parse()
+            For i = 0 To _rows.Count - 1
                 Dim row = i
                 If IsTrue(expr(Function(name) ValueOf(row, IndexOf(name)))) Then
                     _position = i
