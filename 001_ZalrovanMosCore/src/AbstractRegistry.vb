@@ -47,7 +47,7 @@ Public MustInherit Class AbstractRegistry(Of T)
 
     Public Sub SetRegistoryInfo(ByVal info As RegistoryInfo(Of T))
         If Not info.HasKey Then
-            Registry.CurrentUser.DeleteSubKey(Key)
+            Registry.CurrentUser.DeleteSubKey(Key, False)
         Else
             If Not info.HasName Then
                 DeleteValue()
@@ -94,8 +94,7 @@ Public MustInherit Class AbstractRegistry(Of T)
     Public Sub SetValueToRegistry(ByVal value As T)
         Using regKey = Registry.CurrentUser.OpenSubKey(Me.Key, True)
             If regKey Is Nothing Then
-                Registry.CurrentUser.CreateSubKey(Me.Key)
-                Using cKey = Registry.CurrentUser.OpenSubKey(Me.Key, True)
+                Using cKey = Registry.CurrentUser.CreateSubKey(Me.Key)
                     cKey.SetValue(Me.Name, value)
                 End Using
                 Return
@@ -115,8 +114,7 @@ Public MustInherit Class AbstractRegistry(Of T)
                     Return
                 End If
 
-                Registry.CurrentUser.CreateSubKey(keyName)
-                Using cKey = Registry.CurrentUser.OpenSubKey(keyName, True)
+                Using cKey = Registry.CurrentUser.CreateSubKey(keyName)
                     For Each value In values
                         cKey.SetValue(value.Key, value.Value)
                     Next
