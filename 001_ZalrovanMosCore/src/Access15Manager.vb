@@ -214,11 +214,14 @@ Public Class Access15Manager
             ' Checks the field rather than the property, so this test never starts Access.
             If _application Is Nothing Then
                 Return False
-            ElseIf _application.CurrentDb Is Nothing Then
-                Return False
-            Else
-                Return True
             End If
+            Dim db As Microsoft.Office.Interop.Access.DAO.Database = Nothing
+            Try
+                db = _application.CurrentDb()
+                Return db IsNot Nothing
+            Finally
+                ComObjectRelease(db)
+            End Try
         End Get
     End Property
 
@@ -280,12 +283,13 @@ Public Class Access15Manager
 
             Dim pid As Integer
             Dim threadId As Integer = GetWindowThreadProcessId(New IntPtr(Me.HWnd), pid)
-            Dim p As Process = Process.GetProcessById(pid)
-            SetForegroundWindow(New IntPtr(Me.HWnd))
+            Using p As Process = Process.GetProcessById(pid)
+                SetForegroundWindow(New IntPtr(Me.HWnd))
 
-            ' Waits until Access is ready for input before UserForm_Initialize and the dialog
-            ' handling act on its window.
-            p.WaitForInputIdle()
+                ' Waits until Access is ready for input before UserForm_Initialize and the dialog
+                ' handling act on its window.
+                p.WaitForInputIdle()
+            End Using
 
             User32APIUtility.UserForm_Initialize(New IntPtr(Me.HWnd))
 
@@ -321,10 +325,11 @@ Public Class Access15Manager
 
             Dim pid As Integer
             Dim threadId As Integer = GetWindowThreadProcessId(New IntPtr(Me.HWnd), pid)
-            Dim p As Process = Process.GetProcessById(pid)
-            SetForegroundWindow(New IntPtr(Me.HWnd))
+            Using p As Process = Process.GetProcessById(pid)
+                SetForegroundWindow(New IntPtr(Me.HWnd))
 
-            p.WaitForInputIdle()
+                p.WaitForInputIdle()
+            End Using
             User32APIUtility.UserForm_Initialize(New IntPtr(Me.HWnd))
             EnabledConfirmationDialog()
 
@@ -387,9 +392,10 @@ Public Class Access15Manager
             ' shown in a message box and rethrown.
             If Not Me.HWnd = -1 Then
                 Dim threadId As Integer = GetWindowThreadProcessId(New IntPtr(Me.HWnd), pid)
-                Dim p As Process = Process.GetProcessById(pid)
-                SetForegroundWindow(New IntPtr(Me.HWnd))
-                p.WaitForInputIdle()
+                Using p As Process = Process.GetProcessById(pid)
+                    SetForegroundWindow(New IntPtr(Me.HWnd))
+                    p.WaitForInputIdle()
+                End Using
             End If
         Catch ex As Exception
             If ex.HResult = RPC_NOT_FOUND Then
@@ -459,10 +465,9 @@ Public Class Access15Manager
             Next
 
         Catch ex As Exception
-            ' Every failure ends here without being reported, including the
-            ' InvalidEnumArgumentException for an unsupported objectType. Callers only ever see a
-            ' plain return.
-            Return
+            ' Every failure ends here and is passed on to the caller, including the
+            ' InvalidEnumArgumentException for an unsupported objectType.
+            Throw
         Finally
             ComObjectRelease(docmd)
         End Try
@@ -475,9 +480,10 @@ Public Class Access15Manager
         Try
             If Not Me.HWnd = -1 Then
                 Dim threadId As Integer = GetWindowThreadProcessId(New IntPtr(Me.HWnd), pid)
-                Dim p As Process = Process.GetProcessById(pid)
-                SetForegroundWindow(New IntPtr(Me.HWnd))
-                p.WaitForInputIdle()
+                Using p As Process = Process.GetProcessById(pid)
+                    SetForegroundWindow(New IntPtr(Me.HWnd))
+                    p.WaitForInputIdle()
+                End Using
             End If
         Catch ex As Exception
             If ex.HResult = RPC_NOT_FOUND Then
@@ -544,14 +550,17 @@ Public Class Access15Manager
                 '強制終了に見える形で終了してよい場合は呼び出し側で強制終了することとする。
                 Dim terminatedSafely As Boolean = False
                 Try
-                    ' Checked once, right after Quit. A True result leaves terminatedSafely False
-                    ' and leads to ForceQuit.
-                    If Not OfficeManagerFactory.IsAlreadyRunOfficeApplication() Then
-                        LogUtility.WriteEntry(MethodInfo.GetCurrentMethod(), "MSACCESS.EXEプロセスが無くなったことを確認", TraceEventType.Information)
-                        terminatedSafely = True
-                    End If
+                    ' Checked right after Quit and then every 200 ms until no MSACCESS process
+                    ' remains.
+                    Do
+                        If Not OfficeManagerFactory.IsAlreadyRunOfficeApplication() Then
+                            LogUtility.WriteEntry(MethodInfo.GetCurrentMethod(), "MSACCESS.EXEプロセスが無くなったことを確認", TraceEventType.Information)
+                            terminatedSafely = True
+                            Exit Do
+                        End If
 
-                    Thread.Sleep(200)
+                        Thread.Sleep(200)
+                    Loop
                 Catch ex As Exception
                     'RPCサーバーとの通信網が絶たれた段階で終了する。
                     LogUtility.WriteEntry(MethodInfo.GetCurrentMethod(), "RPCサーバ接続不能を確認", TraceEventType.Information)
@@ -662,7 +671,7 @@ Public Class Access15Manager
         End If
         Dim index As Integer = 0
         Dim command = splitedCommand(index)
-        Do Until command.StartsWith("""") = False
+        Do Until command.StartsWith("""") = False OrElse (command.Length > 1 AndAlso command.EndsWith(""""))
             index = index + 1
             ' A quote that never closes gives False.
             If splitedCommand.Length < index + 1 Then
@@ -1293,6 +1302,7 @@ Public Class Access15Manager
             objs = crtData.AllTables
             Dim count As Integer = 0
             For i As Integer = 0 To objs.Count - 1
+                ComObjectRelease(obj)
                 obj = objs.Item(i)
                 ' Names starting with "MSys" are Access system tables and are not counted. For
                 ' example, MSysObjects, MSysQueries and Orders give a count of 1. The query, form
