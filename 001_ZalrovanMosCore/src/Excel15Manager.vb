@@ -290,7 +290,7 @@ Public Class Excel15Manager
     ''' </summary>
     Public Overrides Sub Close(filePath As String)
         Try
-            If Me._application.DisplayAlerts Then
+            If Me._application IsNot Nothing AndAlso Me._application.DisplayAlerts Then
                 Me._application.DisplayAlerts = False
             End If
         Catch exp As COMException
@@ -327,11 +327,11 @@ Public Class Excel15Manager
 
         Try
             wb.Save()
-        Catch exp As COMException
+        Catch exp As COMException When Me._application Is Nothing
             '開いているファイル（Application）無しの場合
         Catch exp As Exception
-            ' COMException is caught above and ignored entirely. Other exceptions carrying these
-            ' two HResults are also ignored; anything else is shown to the user and rethrown.
+            ' A COMException is ignored above only when no application is attached. Exceptions
+            ' carrying these two HResults are also ignored; anything else is shown to the user and rethrown.
             Select Case exp.HResult
                 Case RPC_NOT_FOUND
                     '操作対象が既に存在しない場合（前のチェーンで閉じちゃった場合）はno-op
@@ -481,7 +481,7 @@ Public Class Excel15Manager
         Dim index As Integer = 0
         Dim exePath As String = pathElements(index)
 
-        While exePath.StartsWith("""")
+        While exePath.StartsWith("""") AndAlso Not (exePath.Length > 1 AndAlso exePath.EndsWith(""""))
             index += 1 '' “ " ” を検出したら1トークン読み飛ばす
             If pathElements.Length < (index + 1) Then
                 Return False
