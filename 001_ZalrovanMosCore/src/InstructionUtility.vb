@@ -246,7 +246,9 @@ Public Class InstructionUtility
 
                 ' An empty group has no group{n} anchor because it was skipped above, so its
                 ' sample points to the group held in menuSampleGroup.
-                If qg.GetQuestionRows().Count = 0 Then
+                If qg.GetQuestionRows().Count = 0 AndAlso menuSampleGroup Is Nothing Then
+                    sampleSheet.AppendLine(String.Format(NoGroupSampleFormat, sample.TestResultImageId, qg.Name, dataTest.Sort, sample.Name))
+                ElseIf qg.GetQuestionRows().Count = 0 Then
                     '中身が無いグループの時
                     sampleSheet.AppendLine(String.Format(SampleFormat, sample.TestResultImageId, menuSampleGroup.QuestionGroupId, qg.Name, dataTest.Sort, sample.Name))
                 Else
@@ -418,7 +420,9 @@ Public Class InstructionUtility
                 dataTest = qg.TestRow
                 ' An empty group's sample uses the group held in menuSampleGroup for its back
                 ' link, since that group has no heading of its own.
-                If qg.GetQuestionRows().Count = 0 Then
+                If qg.GetQuestionRows().Count = 0 AndAlso menuSampleGroup Is Nothing Then
+                    sampleSheet.AppendLine(String.Format(NoGroupSampleFormat, sample.TestResultImageId, qg.Name, dataTest.Sort, sample.Name))
+                ElseIf qg.GetQuestionRows().Count = 0 Then
                     '中身が無いグループの時
                     sampleSheet.AppendLine(String.Format(SampleFormat, sample.TestResultImageId, menuSampleGroup.QuestionGroupId, qg.Name, dataTest.Sort, sample.Name))
                 Else
