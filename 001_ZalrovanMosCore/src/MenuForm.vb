@@ -383,14 +383,16 @@ Public Class MenuForm
                             Dim fn As String = Path.GetFileNameWithoutExtension(resultfi.Name)
                             ' Polling continues until the main window title contains the file name
                             ' without its extension. DoEvents keeps this form pumping messages
-                            ' between the 100 ms sleeps, and the loop has no other exit.
-                            Do While String.IsNullOrEmpty(resultProcess.MainWindowTitle) OrElse Not resultProcess.MainWindowTitle.Contains(fn)
+                            ' between the 100 ms sleeps, and the loop also ends when the process exits.
+                            Do While Not resultProcess.HasExited AndAlso (String.IsNullOrEmpty(resultProcess.MainWindowTitle) OrElse Not resultProcess.MainWindowTitle.Contains(fn))
                                 Threading.Thread.Sleep(100)
                                 resultProcess.Refresh()
                                 System.Windows.Forms.Application.DoEvents()
                             Loop
-                            User32APIUtility.SetWindowPos(resultProcess.MainWindowHandle, IntPtr.Zero, processX, 0, processW, processH, CType(0, User32APIUtility.SetWindowPosFlags))
-                            User32APIUtility.UserForm_Initialize(resultProcess.MainWindowHandle)
+                            If Not resultProcess.HasExited Then
+                                User32APIUtility.SetWindowPos(resultProcess.MainWindowHandle, IntPtr.Zero, processX, 0, processW, processH, CType(0, User32APIUtility.SetWindowPosFlags))
+                                User32APIUtility.UserForm_Initialize(resultProcess.MainWindowHandle)
+                            End If
                         End If
                     Else
                         MessageBox.Show(My.Resources.MessageResultFileNotFound, AssemblyUtility.GetApplicationName(Nothing), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, MessageBoxOptions.ServiceNotification)
