@@ -156,8 +156,10 @@ Public Class OfficeManagerFactory
         For Each name As String In procNames
             Dim procs() As Process = Process.GetProcessesByName(name)
             For Each proc As Process In procs
-                proc.CloseMainWindow()
-                proc.WaitForExit(5000)
+                Using proc
+                    proc.CloseMainWindow()
+                    proc.WaitForExit(5000)
+                End Using
             Next
         Next
     End Sub
