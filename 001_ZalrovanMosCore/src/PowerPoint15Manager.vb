@@ -61,6 +61,8 @@ Public Class PowerPoint15Manager
 	Private _isApplicationVisible As Boolean
 	''' <summary>アプリケーション終了処理中のフラグ</summary>
 	Private _isApplicationQuiting As Boolean = False
+	''' <summary>マネージャによるクローズ処理中のフラグ</summary>
+	Private _isClosingByManager As Boolean = False
 	''' <summary>アプリケーションのウィンドウの位置-上端</summary>
 	Private _top As Integer
 	''' <summary>アプリケーションのウィンドウの位置-左端</summary>
@@ -342,7 +344,12 @@ Public Class PowerPoint15Manager
 		' An unknown file name returns Nothing from the Hashtable and is ignored.
 		If pres Is Nothing Then Return
 
-		pres.Close()
+		Me._isClosingByManager = True
+		Try
+			pres.Close()
+		Finally
+			Me._isClosingByManager = False
+		End Try
 		Me._files.Remove(fileName)
 	End Sub
 
@@ -373,14 +380,16 @@ Public Class PowerPoint15Manager
 				Dim filePath As String = IO.Path.Combine(dirPath, baseFileName & ext)
 
 				Try
-					' Every exception from SaveAs or Save is swallowed here, so only failures
-					' in the handle, process or property steps reach the outer handler.
+					' Only the dialog-active error from SaveAs or Save is swallowed here; any
+					' other error reaches the outer handler.
 					pres.SaveAs(filePath,
 							PowerPoint.PpSaveAsFileType.ppSaveAsOpenXMLPresentationMacroEnabled,
 							Microsoft.Office.Core.MsoTriState.msoTriStateMixed)
 				Catch ex As Exception
 					If ex.HResult = CAN_NOT_OVERWRITE_SAVE_OR_ACTIVE_PRESENTATION_NOT_FOUND Then
 						'ダイアログがアクティブでありプロパティにアクセスできない
+					Else
+						Throw
 					End If
 				End Try
 
@@ -390,6 +399,8 @@ Public Class PowerPoint15Manager
 				Catch ex As Exception
 					If ex.HResult = CAN_NOT_OVERWRITE_SAVE_OR_ACTIVE_PRESENTATION_NOT_FOUND Then
 						'ダイアログがアクティブでありプロパティにアクセスできない
+					Else
+						Throw
 					End If
 				End Try
 			End If
@@ -610,12 +621,12 @@ Public Class PowerPoint15Manager
 	End Function
 
 	''' <summary>
-	''' Unless Quit is running, every PresentationBeforeClose event is cancelled. Quit sets the
+	''' Unless Quit or Close is running, every PresentationBeforeClose event is cancelled. Quit sets the
 	''' flag and clears it again in its Finally.
 	''' </summary>
 	Private Sub _application_DocumentBeforeClose(ByVal Pres As PowerPoint.Presentation, ByRef Cancel As Boolean) Handles _application.PresentationBeforeClose
 		' 終了処理中は抑止ダイアログは表示させない
-		If _isApplicationQuiting Then Return
+		If _isApplicationQuiting OrElse _isClosingByManager Then Return
 
 		'User操作でファイルを閉じる場合はCancel
 		Cancel = True
@@ -651,7 +662,7 @@ Public Class PowerPoint15Manager
 		' Files\Microsoft, Office\Office15\POWERPNT.EXE" and more. Tokens are joined with one
 		' space until a token ends in a quote. If the tokens run out first, the method returns
 		' False.
-		Do While executableFilePathItem.StartsWith(CStr(""""))
+		Do While executableFilePathItem.StartsWith(CStr("""")) AndAlso Not (executableFilePathItem.Length > 1 AndAlso executableFilePathItem.EndsWith(CStr("""")))
 			executableFilePathIndex += 1
 			If executableFilePaths.Length < executableFilePathIndex + 1 Then
 				Return False
