@@ -8,12 +8,11 @@ Namespace PowerPoint2013Wrapper.Charts
         End Sub
 
         ''' <summary>
-        ''' A position element without a val attribute is reported as Top, so callers cannot tell it
-        ''' apart from an explicit top setting.
+        ''' A position element without a val attribute is reported as Right, the schema default.
         ''' </summary>
         Public ReadOnly Property Value As DocumentFormat.OpenXml.Drawing.Charts.LegendPositionValues
             Get
-                If Source.Val Is Nothing Then return DocumentFormat.OpenXml.Drawing.Charts.LegendPositionValues.Top
+                If Source.Val Is Nothing Then return DocumentFormat.OpenXml.Drawing.Charts.LegendPositionValues.Right
                 Return Source.Val.Value
             End Get
         End Property
