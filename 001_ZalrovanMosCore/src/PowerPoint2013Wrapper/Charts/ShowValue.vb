@@ -15,7 +15,8 @@ Namespace PowerPoint2013Wrapper.Charts
         Public ReadOnly Property Value As Boolean
             Get
                 ' The attribute is read on every call rather than copied at construction.
-                Return Me.Source.Val.Value
+                ' An omitted val attribute takes the schema default of true.
+                Return Me.Source.Val Is Nothing OrElse Me.Source.Val.Value
             End Get
         End Property
 
