@@ -32,6 +32,7 @@ Namespace PowerPoint2013Wrapper.Drawing
 
                 If _hyperlink Is Nothing Then
                     Dim slide = Source.Ancestors(Of DocumentFormat.OpenXml.Presentation.Slide)().FirstOrDefault
+                    If slide Is Nothing Then Return Nothing
                     For Each referee In slide.SlidePart.HyperlinkRelationships
                         ' String.Equals is ordinal here, so ids must match exactly, including
                         ' case.
