@@ -58,6 +58,7 @@ Namespace PowerPoint2013Wrapper.Drawing
             Get
                 ' The text is built once and cached. Later reads return the same string.
                 If _text Is Nothing Then
+                    If Paragraphs Is Nothing Then Return String.Empty
                     Dim sb = New StringBuilder
                     For Each para In Paragraphs
                         sb.Append(para.Text)
