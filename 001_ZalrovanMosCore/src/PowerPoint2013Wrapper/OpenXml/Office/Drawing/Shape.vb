@@ -76,9 +76,9 @@ Namespace PowerPoint2013Wrapper.OpenXml.Office.Drawing
         Public ReadOnly Property RunTexts As List(Of String)
             Get
                 Dim runTexts1 = New List(Of String)
-                ' Looks only at a:r elements that are direct children of the shape, not at runs
-                ' nested inside the text body's paragraphs. A new list is returned on each read.
-                Using enumerator = Source.Elements(Of DocumentFormat.OpenXml.Drawing.Run)().GetEnumerator()
+                ' Looks at all a:r elements under the shape, including runs nested inside the
+                ' text body's paragraphs. A new list is returned on each read.
+                Using enumerator = Source.Descendants(Of DocumentFormat.OpenXml.Drawing.Run)().GetEnumerator()
                     Dim runElement As DocumentFormat.OpenXml.Drawing.Run
                     While enumerator.MoveNext()
                         runElement = enumerator.Current
