@@ -33,12 +33,20 @@ Namespace PowerPoint2013Wrapper.Presentation
 		''' </summary>
 		Public ReadOnly Property CalculationMode As DocumentFormat.OpenXml.Presentation.AnimateBehaviorCalculateModeValues
 			Get
+				If Source.CalculationMode Is Nothing Then
+					Return Nothing
+				End If
+
 				Return Source.CalculationMode
 			End Get
 		End Property
 
 		Public ReadOnly Property ValueType As DocumentFormat.OpenXml.Presentation.AnimateBehaviorValues
 			Get
+				If Source.ValueType Is Nothing Then
+					Return Nothing
+				End If
+
 				Return Source.ValueType
 			End Get
 		End Property
