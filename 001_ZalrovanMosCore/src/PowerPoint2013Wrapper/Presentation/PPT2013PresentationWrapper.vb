@@ -452,10 +452,12 @@ Namespace PowerPoint2013Wrapper.Presentation
                     Return _animateList
                 End If
                 If _animateList Is Nothing Then
-                    ' Only direct Animate children of this node are listed, not those under nested
-                    ' time nodes. The list is built once and reused afterwards. When there are no
-                    ' Animate children it is empty, never Nothing.
-                    _animateList = (From anim In Source.Elements(Of DocumentFormat.OpenXml.Presentation.Animate)()).ToList().ConvertAll(
+                    ' Only Animate elements directly in this node's child time node list are listed,
+                    ' not those under nested time nodes. The list is built once and reused afterwards.
+                    ' When there are no such Animate elements it is empty, never Nothing.
+                    _animateList = (From anim In If(Source.ChildTimeNodeList Is Nothing,
+                                                    Enumerable.Empty(Of DocumentFormat.OpenXml.Presentation.Animate)(),
+                                                    Source.ChildTimeNodeList.Elements(Of DocumentFormat.OpenXml.Presentation.Animate)())).ToList().ConvertAll(
                             Function(anim As DocumentFormat.OpenXml.Presentation.Animate)
                                 Return New Animate(Document, anim)
                             End Function)
