@@ -64,6 +64,7 @@ Namespace PowerPoint2013Wrapper.Presentation
                 ' values are slide ids.
                 If _slideIdList Is Nothing Then
                     _slideIdList = New Dictionary(Of String, UInt32)
+                    If Base.SlideIdList Is Nothing Then Return _slideIdList
                     For Each id In Base.SlideIdList.Elements(Of DocumentFormat.OpenXml.Presentation.SlideId)()
                         Dim relId = id.RelationshipId.Value
                         Dim uri = (From p In _parent.Document.PresentationPart.Parts
