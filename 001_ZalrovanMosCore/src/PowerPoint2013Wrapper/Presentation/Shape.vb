@@ -92,6 +92,7 @@ Namespace PowerPoint2013Wrapper.Presentation
                 ' paragraphs are joined with no separator, so runs "Hello" and "World" in two
                 ' paragraphs give "HelloWorld".
                 Dim sb As New StringBuilder
+                If Source.TextBody Is Nothing Then Return String.Empty
                 Dim collection = Source.TextBody.Descendants(Of DocumentFormat.OpenXml.Drawing.Run)()
                 For Each r In collection
                     Dim t = r.Elements(Of DocumentFormat.OpenXml.Drawing.Text)().FirstOrDefault
@@ -108,9 +109,8 @@ Namespace PowerPoint2013Wrapper.Presentation
         Public ReadOnly Property RunTexts As List(Of String)
             Get
                 Dim list As New List(Of String)
-                ' Elements returns direct children only, so runs nested inside the text body's
-                ' paragraphs are not included here.
-                For Each r In Source.Elements(Of DocumentFormat.OpenXml.Drawing.Run)
+                ' Descendants includes runs nested inside the text body's paragraphs.
+                For Each r In Source.Descendants(Of DocumentFormat.OpenXml.Drawing.Run)()
                     list.Add(r.InnerText)
                 Next
                 Return list
@@ -130,9 +130,11 @@ Namespace PowerPoint2013Wrapper.Presentation
         Public Sub New(document As PresentationDocument, slide As Slide, sp As DocumentFormat.OpenXml.Presentation.Shape)
             MyBase.New(document, sp)
             _slide = slide
-            ' This constructor wraps the text body unconditionally. The other two constructors
-            ' leave TextBody as Nothing when the element is absent.
-            _textBody = New TextBody(document, Source.TextBody)
+            ' Like the other two constructors, this one leaves TextBody as Nothing when the
+            ' element is absent.
+            If Not Source.TextBody Is Nothing Then
+                _textBody = New TextBody(document, Source.TextBody)
+            End If
         End Sub
 
         Public Sub New(document As PresentationDocument, notesSlide As NotesSlide, sp As DocumentFormat.OpenXml.Presentation.Shape)
