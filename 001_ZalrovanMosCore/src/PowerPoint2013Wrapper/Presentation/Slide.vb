@@ -164,6 +164,9 @@ Namespace PowerPoint2013Wrapper.Presentation
         ''' </summary>
         Public ReadOnly Property Name() As String
             Get
+                If Me.Source.CommonSlideData.Name Is Nothing Then
+                    Return Nothing
+                End If
                 Return Me.Source.CommonSlideData.Name.Value
             End Get
         End Property
@@ -973,13 +976,13 @@ Namespace PowerPoint2013Wrapper.Presentation
         End Property
 
         ''' <summary>
-        ''' A missing speed attribute is reported as Medium, so an absent value cannot be told from
-        ''' an explicit medium.
+        ''' A missing speed attribute is reported as Fast, the format's default, so an absent value
+        ''' cannot be told from an explicit fast.
         ''' </summary>
         Public ReadOnly Property Speed() As DocumentFormat.OpenXml.Presentation.TransitionSpeedValues
             Get
                 If Me.Source.Speed Is Nothing Then
-                    Return DocumentFormat.OpenXml.Presentation.TransitionSpeedValues.Medium
+                    Return DocumentFormat.OpenXml.Presentation.TransitionSpeedValues.Fast
                 Else
                     Return Me.Source.Speed.Value
                 End If
