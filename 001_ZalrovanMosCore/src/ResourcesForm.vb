@@ -68,9 +68,11 @@ Public Class ResourcesForm : Implements ITileForm
     Public Sub CloseAllProcess()
         For Each process In _childProcesses
             If process Is Nothing Then Continue For
-            If process.HasExited Then Continue For
-            process.Kill()
-            process.WaitForExit(3000)
+            If Not process.HasExited Then
+                process.Kill()
+                process.WaitForExit(3000)
+            End If
+            process.Dispose()
         Next
         _childProcesses.Clear()
     End Sub
@@ -100,8 +102,10 @@ Public Class ResourcesForm : Implements ITileForm
                 _imageIndex += 1
             Next
         End If
-        LoadResourceFile(Me.TestContent.CurrentQuestionFile, _imageIndex)
-        _imageIndex += 1
+        If Me.TestContent.CurrentQuestionFile IsNot Nothing Then
+            LoadResourceFile(Me.TestContent.CurrentQuestionFile, _imageIndex)
+            _imageIndex += 1
+        End If
         'sampleファイルの取り込み
         For Each file In resourceDirectory.GetFiles()
             ' Hidden files are left out of the list.
@@ -135,8 +139,9 @@ Public Class ResourcesForm : Implements ITileForm
     ''' </summary>
     Private Sub LoadResourceFile(fileInfo As FileInfo, imageIndex As Integer)
         If fileInfo Is Nothing Then Exit Sub
-        Dim fileIcon = Icon.ExtractAssociatedIcon(fileInfo.FullName)
-        FileIconImageList.Images.Add(fileIcon.ToBitmap())
+        Using fileIcon = Icon.ExtractAssociatedIcon(fileInfo.FullName)
+            FileIconImageList.Images.Add(fileIcon.ToBitmap())
+        End Using
 
         Dim picturetem As New ListViewItem(fileInfo.Name)
         picturetem.SubItems.Add(fileInfo.FullName)
@@ -221,8 +226,15 @@ Public Class ResourcesForm : Implements ITileForm
                 Next
                 args = args.Trim()
             End If
-            ' The file path is quoted so that a path with spaces stays one argument.
-            args += Space(1) + """" + fullName + """"
+            ' The file path is quoted so that a path with spaces stays one argument. A file
+            ' placeholder in the registered command is replaced by the path; otherwise it is appended.
+            Dim quotedName As String = """" + fullName + """"
+            Dim placeholderArgs As String = args.Replace("""%1""", "%1").Replace("""%L""", "%1").Replace("%L", "%1")
+            If placeholderArgs.Contains("%1") Then
+                args = placeholderArgs.Replace("%1", quotedName)
+            Else
+                args += Space(1) + quotedName
+            End If
             _childProcesses.Add(Process.Start(appName, args))
         Catch ex As Exception
             LogUtility.WriteException(ex, TraceEventType.Error, System.Reflection.MethodBase.GetCurrentMethod().Name)
