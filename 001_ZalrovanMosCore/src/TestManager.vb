@@ -233,6 +233,7 @@ Public Class TestManager
         ' The text is set before Start so the progress thread reads it when it builds its
         ' form.
         _progressText = "試験の準備を行っています..."
+        _isProgresVisible = True
         showProgressThread.Start()
 
         Try
@@ -309,7 +310,6 @@ Public Class TestManager
     ''' responsive while the calling thread works. It polls every 100 ms.
     ''' </summary>
     Private Sub ShowProgress()
-        _isProgresVisible = True
         Using proressForm As New ProgressForm()
             proressForm.ProgressLabel.Text = _progressText
             proressForm.Show()
@@ -342,6 +342,7 @@ Public Class TestManager
             For Each question In _currentTestContent.TestRow.GetQuestionRows()
                 FinalizeSettings(question)
             Next
+            FinalizeSettingsOnce()
         End If
 
         FileUtility.RestoreOfficeUiSettings()
@@ -708,6 +709,7 @@ Public Class TestManager
 
         ' Because _realModeTimer is WithEvents, assigning a new Timer moves the Tick handler
         ' to it. The 100 ms interval sets how often the remaining time refreshes.
+        If _realModeTimer IsNot Nothing Then _realModeTimer.Dispose()
         _realModeTimer = New Timer()
         _realModeTimer.Interval = 100
 
@@ -950,8 +952,8 @@ Public Class TestManager
     Private Sub OfficeManager_SlideShowBegin(ByVal sender As Object, ByVal e As EventArgs)
         If TypeOf _currentOfficeManager Is PowerPoint15Manager Then
             Application.DoEvents()
-            User32APIUtility.ShowWindow(_commandHandle, 0)
-            User32APIUtility.ShowWindow(_instructionsHandle, 0)
+            User32APIUtility.ShowWindow(_command.Handle, 0)
+            User32APIUtility.ShowWindow(_instructions.Handle, 0)
             Application.DoEvents()
 
             Dim ppt As PowerPoint15Manager = DirectCast(_currentOfficeManager, PowerPoint15Manager)
@@ -964,10 +966,10 @@ Public Class TestManager
             Application.DoEvents()
             ' ShowWindow with 9 restores both windows. The command form is then made topmost
             ' without moving, resizing or activating it.
-            User32APIUtility.ShowWindow(_instructionsHandle, 9)
-            User32APIUtility.ShowWindow(_commandHandle, 9)
+            User32APIUtility.ShowWindow(_instructions.Handle, 9)
+            User32APIUtility.ShowWindow(_command.Handle, 9)
             Application.DoEvents()
-            User32APIUtility.SetWindowPos(_commandHandle, User32APIUtility.HWND_TOPMOST, 0, 0, 0, 0, User32APIUtility.SetWindowPosFlags.IgnoreResize Or User32APIUtility.SetWindowPosFlags.IgnoreMove Or User32APIUtility.SetWindowPosFlags.DoNotActivate)
+            User32APIUtility.SetWindowPos(_command.Handle, User32APIUtility.HWND_TOPMOST, 0, 0, 0, 0, User32APIUtility.SetWindowPosFlags.IgnoreResize Or User32APIUtility.SetWindowPosFlags.IgnoreMove Or User32APIUtility.SetWindowPosFlags.DoNotActivate)
             ' The topmost call is repeated once later by IdleAndCommandBringToFront.
             _isWaitingIdleAndCommandBringToFront = True
             Application.DoEvents()
@@ -983,7 +985,7 @@ Public Class TestManager
         If _command Is Nothing OrElse _command.IsDisposed Then Return
         Threading.Thread.Sleep(200)
         Application.DoEvents()
-        User32APIUtility.SetWindowPos(_commandHandle, User32APIUtility.HWND_TOPMOST, 0, 0, 0, 0, User32APIUtility.SetWindowPosFlags.IgnoreResize Or User32APIUtility.SetWindowPosFlags.IgnoreMove Or User32APIUtility.SetWindowPosFlags.DoNotActivate)
+        User32APIUtility.SetWindowPos(_command.Handle, User32APIUtility.HWND_TOPMOST, 0, 0, 0, 0, User32APIUtility.SetWindowPosFlags.IgnoreResize Or User32APIUtility.SetWindowPosFlags.IgnoreMove Or User32APIUtility.SetWindowPosFlags.DoNotActivate)
         _isWaitingIdleAndCommandBringToFront = False
     End Sub
 
@@ -1044,6 +1046,7 @@ Public Class TestManager
         ' 採点を行っています...
         Dim showProgressThread As New Threading.Thread(AddressOf ShowProgress)
         _progressText = "採点を行っています..."
+        _isProgresVisible = True
         showProgressThread.Start()
 
         Try
@@ -1154,9 +1157,8 @@ Public Class TestManager
                     Dim number As Integer = 0
                     Try
                         For Each question As MosDataSet.QuestionRow In _currentTestContent.TestRow.GetQuestionRows()
-                            ' A question whose verification throws adds no rows. It then drops
-                            ' out of the denominator in SaveTestResult as well as the
-                            ' numerator.
+                            ' A question whose verification throws adds one failed row, so it
+                            ' still counts in the denominator in SaveTestResult.
                             Try
                                 For Each testResult As MosDataSet.TestResultDetailRow In Verify(question)
                                     number += 1
@@ -1164,6 +1166,13 @@ Public Class TestManager
                                     testResults.Add(testResult)
                                 Next
                             Catch ex As Exception
+                                LogUtility.WriteException(ex, TraceEventType.Error, "Verify")
+                                number += 1
+                                Dim failedResult As MosDataSet.TestResultDetailRow = Me.DataSource.TestResultDetail.NewTestResultDetailRow
+                                failedResult.Number = number
+                                failedResult.QuestionRow = question
+                                failedResult.IsSuccess = False
+                                testResults.Add(failedResult)
 
                             End Try
                         Next
