@@ -65,8 +65,8 @@ Public Class UpdateManager
             Dim currentVersion = FileUtility.GetCurrentVersion
 
             Dim lastRelease As String = String.Empty
-            For Each row In (From r In Me.UpdateInfo.UpdateInfo Where currentVersion.Replace(".", "") <= r.Version.Replace(".", ""))
-                If lastRelease < row.Version.Replace(".", "") Then
+            For Each row In (From r In Me.UpdateInfo.UpdateInfo Where CompareVersion(currentVersion, r.Version) <= 0)
+                If String.IsNullOrEmpty(lastRelease) OrElse CompareVersion(lastRelease, row.Version) < 0 Then
                     lastRelease = row.Version
                 End If
             Next
@@ -74,6 +74,19 @@ Public Class UpdateManager
             Return lastRelease
         End Get
     End Property
+
+    Private Shared Function CompareVersion(ByVal a As String, ByVal b As String) As Integer
+        Dim x = If(a, String.Empty).Split("."c)
+        Dim y = If(b, String.Empty).Split("."c)
+        For i = 0 To Math.Max(x.Length, y.Length) - 1
+            Dim p As Long = 0
+            Dim q As Long = 0
+            If i < x.Length Then Long.TryParse(x(i), p)
+            If i < y.Length Then Long.TryParse(y(i), q)
+            If p <> q Then Return p.CompareTo(q)
+        Next
+        Return 0
+    End Function
 
     Private ReadOnly Property LastUpdateData As MosDataSet.LastUpdateRow
         Get
@@ -165,7 +178,7 @@ Public Class UpdateManager
 
         Dim currentVersion = FileUtility.GetCurrentVersion
         Dim removeCollection As New List(Of MosDataSet.UpdateInfoRow)
-        For Each removeRow In (From row In newInfo.UpdateInfo Where row.Version.Replace(".", "") <= currentVersion.Replace(".", ""))
+        For Each removeRow In (From row In newInfo.UpdateInfo Where CompareVersion(row.Version, currentVersion) <= 0)
             removeCollection.Add(removeRow)
         Next
 
