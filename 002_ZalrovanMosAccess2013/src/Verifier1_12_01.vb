@@ -76,6 +76,11 @@ Public Class Verifier1_12_01 : Inherits AbstractAccessVerifier
             End If
 
         Finally
+            Access15Manager.ComObjectRelease(fields)
+            If rs IsNot Nothing Then
+                rs.Close()
+            End If
+            Access15Manager.ComObjectRelease(rs)
             Access15Manager.ComObjectRelease(tableDef)
             Access15Manager.ComObjectRelease(tableDefs)
             Access15Manager.ComObjectRelease(db)
