@@ -49,6 +49,8 @@ Public Class Verifier1_13_01 : Inherits AbstractAccessVerifier
             fields = tableDef.Fields
 
             For Each targetFieldName As String In FieldNames
+                Access15Manager.ComObjectRelease(field)
+                field = Nothing
                 field = fields(targetFieldName)
 
                 If String.IsNullOrEmpty(GetPropertyValue(field, "InputMask")) = False Then
