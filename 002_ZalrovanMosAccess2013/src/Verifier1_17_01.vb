@@ -86,6 +86,7 @@ Public Class Verifier1_17_01
                         Try
                             Dim fieldsVerifiedCount As Integer = 0
                             For indexF As Integer = 0 To fields.Count - 1 Step 1
+                                If field IsNot Nothing Then Access15Manager.ComObjectRelease(field)
                                 field = fields(indexF)
                                 ' A field passes only if its SourceTable is listed, its name
                                 ' belongs to that table, and it sits in its expected position.
