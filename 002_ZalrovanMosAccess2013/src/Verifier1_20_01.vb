@@ -127,6 +127,7 @@ Public Class Verifier1_20_01
                         Try
                             Dim fieldsVerifiedCount As Integer = 0
                             For indexF As Integer = 0 To fields.Count - 1 Step 1
+                                Access15Manager.ComObjectRelease(field)
                                 field = fields(indexF)
                                 ' Keys.Contains lets a SourceTable value of any table not listed
                                 ' in fieldNamesDict fail this column.
