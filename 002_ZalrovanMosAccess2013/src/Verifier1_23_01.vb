@@ -77,6 +77,7 @@ Public Class Verifier1_23_01
                             ' the order matters. For example, with 予約日 placed before 使用日, only
                             ' the last field matches, index ends at 3 and the check fails.
                             For fi As Integer = 0 To objFields.Count - 1
+                                If objFFx IsNot Nothing Then Access15Manager.ComObjectRelease(objFFx)
                                 objFFx = objFields.Item(fi)
                                 Dim tableName As String = FieldNames(index).Key
                                 Dim fieldName As String = FieldNames(index).Value
