@@ -27,7 +27,7 @@ Public Class Verifier1_25_01
 
         Dim objApp As Microsoft.Office.Interop.Access.Application = WorkOfficeManager.Application
         Dim objDB As Microsoft.Office.Interop.Access.Dao.Database = Nothing
-        Dim objCP As Microsoft.Office.Interop.Access.CurrentProject = objApp.CurrentProject
+        Dim objCP As Microsoft.Office.Interop.Access.CurrentProject = Nothing
         Dim objForms As Microsoft.Office.Interop.Access.Forms = Nothing
 
         Try
