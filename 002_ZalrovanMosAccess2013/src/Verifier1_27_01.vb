@@ -70,6 +70,7 @@ Public Class Verifier1_27_01
                         Dim index As Integer
 
                         For j As Integer = 0 To objChildren.Count - 1
+                            Access15Manager.ComObjectRelease(objCtrl)
                             objCtrl = objChildren.Item(j)
                             If TypeOf objCtrl Is Microsoft.Office.Interop.Access.SubForm Then
                                 objSForm = objCtrl
@@ -82,6 +83,7 @@ Public Class Verifier1_27_01
 
                                 Dim hasUnExpected As Boolean = False
                                 For c1index As Integer = 0 To objSFormCtrls.Count - 1
+                                    Access15Manager.ComObjectRelease(objSFormCtrl)
                                     objSFormCtrl = objSFormCtrls(c1index)
                                     ' String.Contains("") is always True, so unnamed controls
                                     ' are skipped; without this they would advance index.
