@@ -61,6 +61,7 @@ Public Class Verifier1_28_01
                         Dim index As Integer = 0
 
                         For j As Integer = 0 To objChildren.Count - 1
+                            Access15Manager.ComObjectRelease(objCtrl)
                             objCtrl = objChildren.Item(j)
                             If TypeOf objCtrl Is Microsoft.Office.Interop.Access.SubForm Then
                                 objSForm = objCtrl
