@@ -42,6 +42,8 @@ Public Class Verifier1_30_01
             ' Reports lists only open reports, so the report is found by name rather than by a
             ' fixed index.
             For i As Integer = 0 To reports.Count - 1
+                ComObjectRelease(report)
+                report = Nothing
                 report = reports.Item(i)
                 ' Step1 requires no grouping at all; the other steps accept zero to three
                 ' group levels.
