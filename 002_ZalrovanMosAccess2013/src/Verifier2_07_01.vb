@@ -67,6 +67,9 @@ Public Class Verifier2_07_01
             Return rst.NoMatch
 
         Finally
+            If rst IsNot Nothing Then rst.Close()
+            Access15Manager.ComObjectRelease(rst)
+            rst = Nothing
             Access15Manager.ComObjectRelease(tdf)
             tdf = Nothing
             Access15Manager.ComObjectRelease(tdfs)
