@@ -71,6 +71,7 @@ Partial Public Class Verifier2_14_01
     ''' </summary>
     Protected Overrides Function VerifyInnerMistake() As Boolean
         Dim Ac As Access.Application = WorkOfficeManager.Application
+        Dim idxs As Access.Dao.Indexes = Nothing
         Dim db As Access.Dao.Database = Nothing
         Dim tbds As Access.Dao.TableDefs = Nothing
         Dim tbd As Access.Dao.TableDef = Nothing
@@ -84,16 +85,17 @@ Partial Public Class Verifier2_14_01
             fd = fds(FieldName)
             '採用部署[TEXT]フィールドのプロパティを設定します。
             '基本設定タブ
+            idxs = tbd.Indexes
             If Not (fd.AllowZeroLength) Then
                 Return False
             ElseIf Mode = TestMode.Basic Then
                 '作成設定でインデックスの設定
-                If Not (tbd.Indexes.Count = 4) Then
+                If Not (idxs.Count = 4) Then
                     Return False
                 End If
             Else
                 'プライマリキーの設定
-                If (tbd.Indexes.Count <> 4 AndAlso tbd.Indexes.Count <> 5) Then
+                If (idxs.Count <> 4 AndAlso idxs.Count <> 5) Then
                     Return False
                 End If
             End If
@@ -111,6 +113,8 @@ Partial Public Class Verifier2_14_01
         Catch ex As Exception
             Return False
         Finally
+            Access15Manager.ComObjectRelease(idxs)
+            idxs = Nothing
             Access15Manager.ComObjectRelease(fd)
             fd = Nothing
             Access15Manager.ComObjectRelease(fds)
