@@ -54,6 +54,8 @@ Public Class Verifier2_15_01
         ' Declared before Try so Finally can release them. Any not yet reached when a lookup
         ' throws are still Nothing.
         Dim db As DAO.Database = Nothing
+        Dim props As DAO.Properties = Nothing
+        Dim prop As DAO.Property = Nothing
         Dim tdefs As DAO.TableDefs = Nothing
         Dim tdef As DAO.TableDef = Nothing
         Dim flds As DAO.Fields = Nothing
@@ -77,11 +79,15 @@ Public Class Verifier2_15_01
 
             ' Only an exact match with "yyyy" passes. A missing Format property throws here;
             ' there is no Catch, so the error reaches the caller after Finally runs.
-            If (Not (fld.Properties("Format").Value = MEAN_FORMAT)) Then
+            props = fld.Properties
+            prop = props("Format")
+            If (Not (prop.Value = MEAN_FORMAT)) Then
                 Return False
             End If
         Finally
             ' Child objects are released first, in reverse order of acquisition.
+            Access15Manager.ComObjectRelease(prop)
+            Access15Manager.ComObjectRelease(props)
             Access15Manager.ComObjectRelease(fld)
             Access15Manager.ComObjectRelease(flds)
             Access15Manager.ComObjectRelease(tdef)
