@@ -70,6 +70,8 @@ Public Class Verifier2_20_01
                         Try
                             For n As Integer = 0 To flds.Count - 1
 
+                                Access15Manager.ComObjectRelease(fld)
+                                fld = Nothing
                                 fld = flds.Item(n)
 
                                 ' SourceTable is checked so that a 定員 field taken from another
