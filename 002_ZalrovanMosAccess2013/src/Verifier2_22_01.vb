@@ -183,6 +183,10 @@ Public Class Verifier2_22_01
                                 ' starts False.
                                 Dim isAdvance As Boolean = (Mode = TestMode.Test)
                                 For i As Integer = 0 To flds.Count - 1
+                                    If fld IsNot Nothing Then
+                                        ComObjectRelease(fld)
+                                        fld = Nothing
+                                    End If
                                     fld = flds(i)
 
                                     If Not TableNames.Contains(fld.SourceTable) Then
@@ -196,7 +200,7 @@ Public Class Verifier2_22_01
 
                                     If Mode = TestMode.Test Then
                                         ' 本番のときは、順番違いを含めすべてOK
-                                        If Not FieldNamesOrder(i).Equals(fld.Name) Then
+                                        If i >= FieldNamesOrder.Count OrElse Not FieldNamesOrder(i).Equals(fld.Name) Then
                                             Continue For
                                         End If
                                     Else
@@ -205,7 +209,7 @@ Public Class Verifier2_22_01
                                         ' retried against entry 3 and matches. 申込日 at i = 3 is
                                         ' then compared with entry 4, and counter ends at 4.
                                         Dim compareValue As Integer = IIf(isAdvance, i + 1, i)
-                                        If Not FieldNamesOrder(compareValue).Equals(fld.Name) Then
+                                        If compareValue >= FieldNamesOrder.Count OrElse Not FieldNamesOrder(compareValue).Equals(fld.Name) Then
                                             ' Only one shift is granted. After it, any mismatch
                                             ' just skips the field.
                                             If isAdvance Then
@@ -214,7 +218,7 @@ Public Class Verifier2_22_01
                                                 ' 基本フィールドが前にあった！認めよう
                                                 compareValue += 1
                                                 isAdvance = True
-                                                If Not FieldNamesOrder(compareValue).Equals(fld.Name) Then
+                                                If compareValue >= FieldNamesOrder.Count OrElse Not FieldNamesOrder(compareValue).Equals(fld.Name) Then
                                                     Continue For
                                                 End If
                                             End If
@@ -238,6 +242,10 @@ Public Class Verifier2_22_01
                                     Dim kouzaKubunCode As Boolean = True
                                     ' Scans every field, in any position, for 講座.区分コード.
                                     For jndex As Integer = 0 To flds.Count - 1
+                                        If fld IsNot Nothing Then
+                                            ComObjectRelease(fld)
+                                            fld = Nothing
+                                        End If
                                         fld = flds(jndex)
                                         If "講座".Equals(fld.SourceTable) AndAlso "区分コード".Equals(fld.Name) Then
                                             ' 講座から区分コードフィールドを加えた場合のみ
@@ -272,6 +280,9 @@ Public Class Verifier2_22_01
                             Dim sl As Integer = sql.IndexOf("SELECT")
                             Dim il As Integer = sql.IndexOf("INTO")
                             Dim sel As Integer = sl + "SELECT".Length
+                            If sl < 0 OrElse il < sel Then
+                                Continue For
+                            End If
                             Dim selectSection As String = sql.Substring(sel, il - sel)
 
                             Dim selectFields As New List(Of String)
