@@ -48,7 +48,9 @@ Public Class Verifier2_25_01
                     ' result.
                     For Each param In params
                         System.Diagnostics.Debug.WriteLine(param.Name)
+                        ComObjectRelease(param)
                     Next
+                    ComObjectRelease(params)
 
                     Dim flds As Fields = Nothing
                     Try
@@ -59,6 +61,7 @@ Public Class Verifier2_25_01
                             Try
                                 Dim fieldNames As New List(Of String)
                                 For i As Integer = 0 To flds.Count - 1
+                                    ComObjectRelease(fld)
                                     fld = flds(i)
                                     fieldNames.Add(fld.Name)
                                 Next
