@@ -40,6 +40,8 @@ Public Class Verifier2_32_01
                 Dim form As Microsoft.Office.Interop.Access.Form = Nothing
                 form = forms(i)
                 If ("メッセージボックス".Equals(form.Name) = False) Then
+                    Access15Manager.ComObjectRelease(form)
+                    form = Nothing
                     Continue For
                 End If
 
