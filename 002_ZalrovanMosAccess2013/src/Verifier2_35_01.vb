@@ -54,6 +54,7 @@ Public Class Verifier2_35_01
             Dim tf As Boolean = False
             For i As Integer = 0 To reports.Count - 1
 
+                Access15Manager.ComObjectRelease(report)
                 report = reports(i)
                 If (ReportName.Equals(report.Name) = False) Then
                     Continue For
