@@ -58,6 +58,7 @@ Public Class Verifier2_36_01
             ' False unless some entry passes every check.
             For index = 0 To objReports.Count - 1
 
+                Access15Manager.ComObjectRelease(objReport)
                 objReport = objReports(index)
 
                 If ReportName.Equals(objReport.Name) = False Then
