@@ -262,6 +262,8 @@ Public Class Verifier3_02_01
                 Return False
             End If
         Finally
+            Access15Manager.ComObjectRelease(idxs)
+            idxs = Nothing
             Access15Manager.ComObjectRelease(flds)
             flds = Nothing
             Access15Manager.ComObjectRelease(tblDef)
