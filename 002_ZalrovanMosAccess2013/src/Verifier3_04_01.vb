@@ -57,6 +57,7 @@ Public Class Verifier3_04_01
         Dim tblDef As Microsoft.Office.Interop.Access.Dao.TableDef = Nothing
         Dim flds As Microsoft.Office.Interop.Access.Dao.Fields = Nothing
         Dim fld As Microsoft.Office.Interop.Access.Dao.Field = Nothing
+        Dim idxs As Microsoft.Office.Interop.Access.Dao.Indexes = Nothing
         Dim idx As Microsoft.Office.Interop.Access.Dao.Index = Nothing
         Try
             db = app.CurrentDb()
@@ -73,7 +74,8 @@ Public Class Verifier3_04_01
             ' This takes the first index in the collection, whichever it is. With no index on
             ' the table the lookup throws, and the exception leaves the method after the
             ' Finally block.
-            idx = tblDef.Indexes.Item(0)
+            idxs = tblDef.Indexes
+            idx = idxs.Item(0)
 
             ' インデックスが一意でなければミステイク
             If Not idx.Unique Then
@@ -99,6 +101,8 @@ Public Class Verifier3_04_01
             ' idx is released first because it was obtained last.
             Access15Manager.ComObjectRelease(idx)
             idx = Nothing
+            Access15Manager.ComObjectRelease(idxs)
+            idxs = Nothing
             Access15Manager.ComObjectRelease(fld)
             fld = Nothing
             Access15Manager.ComObjectRelease(flds)
