@@ -70,6 +70,8 @@ Public Class Verifier3_06_01
             ' NoMatch True means no row contains a space in either field, which is a pass.
             Return rs.NoMatch
         Finally
+            Access15Manager.ComObjectRelease(rs)
+            rs = Nothing
             Access15Manager.ComObjectRelease(tblDef)
             tblDef = Nothing
             Access15Manager.ComObjectRelease(tblDefs)
