@@ -76,6 +76,13 @@ Public Class Verifier3_09_01
                 ElseIf fieldProperty.Value = FPROP_AGGREGATE_TYPE_NONE Then
                     Return False
                 End If
+
+                Access15Manager.ComObjectRelease(fieldProperty)
+                fieldProperty = Nothing
+                Access15Manager.ComObjectRelease(fieldProperties)
+                fieldProperties = Nothing
+                Access15Manager.ComObjectRelease(field)
+                field = Nothing
             Next
 
             Return True
