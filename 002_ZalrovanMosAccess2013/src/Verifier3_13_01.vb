@@ -135,6 +135,9 @@ Public Class Verifier3_13_01
                             Dim passCount As Integer = 0
                             Dim fieldCount = fields.Count - 1
                             For j As Integer = 0 To fieldCount
+                                If field IsNot Nothing Then
+                                    Access15Manager.ComObjectRelease(field)
+                                End If
                                 field = fields(j)
 
                                 ' Requiring SourceTable to be in TableNames also keeps the
