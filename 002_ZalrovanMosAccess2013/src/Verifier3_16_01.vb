@@ -80,6 +80,7 @@ Public Class Verifier3_16_01
                         Dim l_vIsExists2 = False
                         ' A field counts only when its source table, name and position all match.
                         For ii = 0 To fields.Count - 1
+                            Access15Manager.ComObjectRelease(field)
                             field = fields(ii)
                             If ii < FieldNamesOrder.Count AndAlso FieldNamesOrder(ii).Equals(field.Name) Then count = count + 1
                             ' Rejects a same-named column taken from another table.
@@ -89,9 +90,9 @@ Public Class Verifier3_16_01
                             If Not FieldName.Equals(field.Name) Then
                                 Continue For
                             End If
-                            ' A matching field at index 6 or later makes Item throw
-                            ' ArgumentOutOfRangeException, which leaves the method.
-                            If Not FieldNamesOrder.Item(ii).Equals(field.Name) Then
+                            ' A matching field at index 6 or later is outside the expected
+                            ' order and is not counted.
+                            If ii >= FieldNamesOrder.Count OrElse Not FieldNamesOrder.Item(ii).Equals(field.Name) Then
                                 Continue For
                             End If
                             l_vIsExists2 = True
