@@ -100,6 +100,10 @@ Public Class Verifier3_18_01
                         fields = Nothing
                     End Try
                 Finally
+                    Access15Manager.ComObjectRelease(prop)
+                    prop = Nothing
+                    Access15Manager.ComObjectRelease(props)
+                    props = Nothing
                     Access15Manager.ComObjectRelease(qdf)
                     qdf = Nothing
                 End Try
