@@ -71,6 +71,7 @@ Public Class Verifier3_23_01
                     End If
                     'コントロール中に必要なコントロールがあるか
                     Dim foundCount As Integer = 0
+                    Dim firstFound As Boolean = False
                     For c As Integer = 0 To cs.Count - 1
                         Dim ctr As Microsoft.Office.Interop.Access.Control = Nothing
                         Try
@@ -83,6 +84,9 @@ Public Class Verifier3_23_01
                                 Continue For
                             End If
                             Debug.WriteLine(ctr.Name)
+                            If ctr.Name = ControlNames.First() Then
+                                firstFound = True
+                            End If
                             foundCount += 1
                         Finally
                             Access15Manager.ComObjectRelease(ctr)
@@ -99,6 +103,9 @@ Public Class Verifier3_23_01
                         AndAlso foundCount <> ControlNames.Count - 1 Then
                             Continue For
                         End If
+                    End If
+                    If Not firstFound Then
+                        Continue For
                     End If
                     Dim fct As Microsoft.Office.Interop.Access.Control = Nothing
                     Try
