@@ -93,6 +93,10 @@ Public Class Verifier3_24_01
                             End Try
                         Next
 
+                        If String.IsNullOrEmpty(controlName) Then
+                            Continue For
+                        End If
+
                         ' All three controls are looked up by name in the detail section.
                         corresponding = cs(controlName)
                         topPoint = cs(TopPointControlName)
@@ -119,6 +123,7 @@ Public Class Verifier3_24_01
                     Verifiered = True
                 Finally
                     Access15Manager.ComObjectRelease(cs)
+                    Access15Manager.ComObjectRelease(sc)
                     Access15Manager.ComObjectRelease(f)
                 End Try
             Next
