@@ -84,6 +84,9 @@ Public Class Verifier3_26_01
                     Access15Manager.ComObjectRelease(controls)
                     controls = Nothing
 
+                    Access15Manager.ComObjectRelease(section)
+                    section = Nothing
+
                     Access15Manager.ComObjectRelease(form)
                     form = Nothing
                 End Try
