@@ -102,6 +102,9 @@ Public Class Verifier4_02_01
 
         Finally
             'オブジェクト解放
+            Access15Manager.ComObjectRelease(objRecordset)
+            objRecordset = Nothing
+
             Access15Manager.ComObjectRelease(objTableDef)
             objTableDef = Nothing
 
