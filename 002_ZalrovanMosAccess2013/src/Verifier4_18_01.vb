@@ -126,7 +126,7 @@ Public Class Verifier4_18_01
                         ' Once a field has been skipped, query field i is compared with
                         ' expected field i + 1.
                         Dim X As Integer = IIf(b, i + 1, i)
-                        If Not FieldNamesOrder.Item(X).Equals(f.Name) Then
+                        If X >= FieldNamesOrder.Count OrElse Not FieldNamesOrder.Item(X).Equals(f.Name) Then
                             ' On the first mismatch, try the next expected name and use up the
                             ' skip whether or not it matches. For example, with フリガナ left out,
                             ' 都道府県 at i = 2 misses index 2 and matches index 3, and 住所 at i =
@@ -134,7 +134,7 @@ Public Class Verifier4_18_01
                             If Not b Then
                                 X = X + 1
                                 b = True
-                                If Not FieldNamesOrder.Item(X).Equals(f.Name) Then
+                                If X >= FieldNamesOrder.Count OrElse Not FieldNamesOrder.Item(X).Equals(f.Name) Then
                                     Continue For
                                 End If
                             Else
@@ -156,8 +156,7 @@ Public Class Verifier4_18_01
             Else
                 ' Every present field must have matched, so n must equal the field count,
                 ' either 8 or 7.
-                If n <> FiledsCount AndAlso _
-                    n <> FiledsCount - 1 Then
+                If n <> fFields.Count Then
                     Return False
                 End If
             End If
