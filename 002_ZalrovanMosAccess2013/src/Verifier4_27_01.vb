@@ -40,6 +40,7 @@ Public Class Verifier4_27_01
 
 			For i As Integer = 0 To forms.Count - 1
 
+				Access15Manager.ComObjectRelease(form)
 				form = forms(i)
 
 				If Not Me.FormName.Equals(form.Name) Then
