@@ -54,6 +54,7 @@ Public Class Verifier4_31_01
             Dim result As Boolean = False
 
             For i As Integer = 0 To reports.Count - 1
+                Access15Manager.ComObjectRelease(report)
                 report = reports.Item(i)
                 If Not ReportName.Equals(report.Name) Then
                     Continue For
@@ -66,17 +67,17 @@ Public Class Verifier4_31_01
 
                 ' Each level is matched against its own expected field, so the order matters.
                 ' Swapping two levels fails even when the same three fields are used.
-                groupLevel = report(0)
+                groupLevel = report.GroupLevel(0)
                 If Not MeanGroupLevel1.Equals(groupLevel.ControlSource) Then
                     Continue For
                 End If
 
-                groupLevel = report(1)
+                groupLevel = report.GroupLevel(1)
                 If Not MeanGroupLevel2.Equals(groupLevel.ControlSource) Then
                     Continue For
                 End If
 
-                groupLevel = report(2)
+                groupLevel = report.GroupLevel(2)
                 If Not MeanGroupLevel3.Equals(groupLevel.ControlSource) Then
                     Continue For
                 End If
