@@ -77,6 +77,7 @@ Public Class Verifier4_33_01
 
                         controls = report.Controls
                         For j As Integer = 0 To controls.Count - 1
+                            Access15Manager.ComObjectRelease(control)
                             control = controls.Item(j)
                             ' The target control is skipped here because its border is meant to
                             ' change. VerifyInner checks it.
