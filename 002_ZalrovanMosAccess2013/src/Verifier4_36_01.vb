@@ -29,7 +29,7 @@ Public Class Verifier4_36_01
         Try
             Dim app As Access.Application = Me.WorkOfficeManager.Application
             Dim db As Access.Dao.Database = Nothing
-            Dim cp As Access.CurrentProject = app.CurrentProject
+            Dim cp As Access.CurrentProject = Nothing
             Dim reports As Access.Reports = Nothing
 
             Try
