@@ -54,6 +54,8 @@ Public Class Verifier4_37_01
                     report = reports.Item(i)
 
                     If Not Me.ReportName.Equals(report.Name) Then
+                        Access15Manager.ComObjectRelease(report)
+                        report = Nothing
                         Continue For
                     End If
 
@@ -61,6 +63,9 @@ Public Class Verifier4_37_01
                     controls = report.Controls
                     Dim meanControlCount = 0
                     For j As Integer = 0 To controls.Count - 1
+                        Access15Manager.ComObjectRelease(ctrl)
+                        ctrlText = Nothing
+                        ctrlLabel = Nothing
                         ctrl = controls.Item(j)
 
                         ' A single label in MeanForeColor fails at once, and the outer Finally
