@@ -779,7 +779,7 @@ Public Class Word15Manager
         Dim cand As String = parts(index)
 
         Do
-            If cand.StartsWith(""""c) Then
+            If cand.StartsWith(""""c) AndAlso Not (cand.Length > 1 AndAlso cand.EndsWith(""""c)) Then
                 index += 1
                 If parts.Length < index + 1 Then
                     Return False
