@@ -620,6 +620,7 @@ Public Class Access15Manager
                         TraceEventType.Information)
                     process.Kill()
                 End If
+                process.Dispose()
             Next
         Catch ex As Win32Exception
             '続ける

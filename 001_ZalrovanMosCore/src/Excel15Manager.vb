@@ -403,6 +403,7 @@ Public Class Excel15Manager
             Dim p As Process = Process.GetProcessById(pid)
             p.Kill()
             p.WaitForExit()
+            p.Dispose()
         Catch exp As Win32Exception
             '無視
         End Try

@@ -254,6 +254,7 @@ Public Class PowerPoint15Manager
 
 			Dim threadId As Integer = User32APIUtility.GetWindowThreadProcessId(New IntPtr(Me.HWnd), procId)
 			Dim proc As Process = Process.GetProcessById(procId)
+			proc.Dispose()
 
 			User32APIUtility.SetForegroundWindow(New IntPtr(Me.HWnd))
 
@@ -364,6 +365,7 @@ Public Class PowerPoint15Manager
 				Dim procId As Integer
 				Dim threadId As Integer = User32APIUtility.GetWindowThreadProcessId(New IntPtr(Me.HWnd), procId)
 				Dim proc As Process = Process.GetProcessById(procId)
+				proc.Dispose()
 
 				Dim Msg As UInt32 = 258UI
 				Dim wpara As New IntPtr(27)
@@ -549,6 +551,7 @@ Public Class PowerPoint15Manager
 					LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod, String.Format("PowerPoint 2013 ForceKill:プロセスが存在しているため、process.Killを開始 ProcId:{0}", targetProcess.Id), TraceEventType.Information)
 					targetProcess.Kill()
 				End If
+				targetProcess.Dispose()
 			Next
 			LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod, "Force Quit End", TraceEventType.Information)
 		Catch ex As System.ComponentModel.Win32Exception

@@ -288,6 +288,7 @@ Public Class Word15Manager
             Dim process As Process = Process.GetProcessById(procId)
             User32APIUtility.SetForegroundWindow(New IntPtr(Me.HWnd))
             process.WaitForInputIdle()
+            process.Dispose()
             app.GoBack()
 
             If _files Is Nothing Then
@@ -341,6 +342,7 @@ Public Class Word15Manager
             Dim process As Process = Process.GetProcessById(procId)
             User32APIUtility.SetForegroundWindow(New IntPtr(Me.HWnd))
             process.WaitForInputIdle()
+            process.Dispose()
             Application.GoBack()
 
         Catch excep As Exception
@@ -469,6 +471,7 @@ Public Class Word15Manager
                     If loopConter > 2 Then Exit Do
 
                 Loop
+                process.Dispose()
 
             End If
 
@@ -688,6 +691,7 @@ Public Class Word15Manager
                     LogUtility.WriteEntry(MethodBase.GetCurrentMethod, String.Format("Word 2013 終了処理:プロセスが存在しているため、process.Killを開始 ProcId:{0}", proc.Id), TraceEventType.Information)
                     proc.Kill()
                 End If
+                proc.Dispose()
 
             Next
 
