@@ -62,13 +62,13 @@ Public Class Verifier3_29_01
                 End If
 
                 'グループレベルを取得
-                groupLevel = report(0)
-                ' report(0) is the first group level and report(1) the second. Order matters, so
+                groupLevel = report.GroupLevel(0)
+                ' GroupLevel(0) is the first group level and GroupLevel(1) the second. Order matters, so
                 ' the same two fields swapped fail.
                 If Not MeanGroupLevel1.Equals(groupLevel.ControlSource) Then Continue For
 
 
-                groupLevel = report(1)
+                groupLevel = report.GroupLevel(1)
                 If Not MeanGroupLevel2.Equals(groupLevel.ControlSource) Then Continue For
 
                 If Not MeanRecordSource.Equals(report.RecordSource) Then Continue For
