@@ -223,11 +223,6 @@ Namespace Microsoft.Office.Interop.Access
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(Index As Integer) As Global.Microsoft.Office.Interop.Access.GroupLevel
-            Get
-                Return GroupLevel(Index)
-            End Get
-        End Property
     End Class
 
     ''' <summary>The open forms (or reports) of the file, in the order they were opened.</summary>
