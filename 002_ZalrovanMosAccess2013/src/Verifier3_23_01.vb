@@ -37,7 +37,7 @@ Public Class Verifier3_23_01
             = WorkOfficeManager.Application
         Dim acd As Microsoft.Office.Interop.Access.Dao.Database = Nothing
         Dim acp As Microsoft.Office.Interop.Access.CurrentProject _
-            = ca.CurrentProject
+            = Nothing
         Dim fs As Microsoft.Office.Interop.Access.Forms = Nothing
         Try
             'フォームをデザインビューで開く

@@ -35,7 +35,7 @@ Public Class Verifier4_38_01
         Try
             Dim app As Access.Application = Me.WorkOfficeManager.Application
             Dim db As Access.Dao.Database = Nothing
-            Dim cp As Access.CurrentProject = app.CurrentProject
+            Dim cp As Access.CurrentProject = Nothing
             Dim reports As Access.Reports = Nothing
 
             Try
