@@ -50,6 +50,7 @@ Public Class Verifier1_31_01
 
             Dim result As Boolean = False
             For i As Integer = 0 To reports.Count - 1
+                ComObjectRelease(report)
                 report = reports.Item(i)
                 If Not ReportName.Equals(report.Name) Then
                     Continue For

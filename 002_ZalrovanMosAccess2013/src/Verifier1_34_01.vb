@@ -37,6 +37,7 @@ Public Class Verifier1_34_01
 
             Dim result As Boolean = False
             For i As Integer = 0 To reports.Count - 1
+                ComObjectRelease(report)
                 report = reports.Item(i)
                 If Not ReportName.Equals(report.Name) Then
                     Continue For
@@ -51,6 +52,7 @@ Public Class Verifier1_34_01
                 ' both are present.
                 Dim textCnt As Integer = 0, labelCnt As Integer = 0
                 For j As Integer = 0 To children.Count - 1
+                    ComObjectRelease(ctrl)
                     ctrl = children.Item(j)
                     ' The first text box ends the scan; textCnt then makes result False.
                     If TypeOf ctrl Is Access.TextBox Then

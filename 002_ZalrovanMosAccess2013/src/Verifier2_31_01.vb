@@ -51,6 +51,7 @@ Public Class Verifier2_31_01
 
             For i As Integer = 0 To forms.Count - 1
 
+                Access15Manager.ComObjectRelease(iForm)
                 iForm = forms(i)
                 If (FormName.Equals(iForm.Name) = False) Then
                     Continue For

@@ -47,6 +47,7 @@ Public Class Verifier2_34_01
 
             Dim tf As Boolean = False
             For i As Integer = 0 To reports.Count - 1
+                Access15Manager.ComObjectRelease(report)
                 report = reports(i)
 
                 If (ReportName.Equals(report.Name) = False) Then

@@ -49,6 +49,7 @@ Public Class Verifier2_37_01
             Dim isMeanReportHeader As Boolean = False
             For index = 0 To objReports.Count - 1
 
+                Access15Manager.ComObjectRelease(objReport)
                 objReport = objReports(index)
 
                 If ReportName.Equals(objReport.Name) = False Then

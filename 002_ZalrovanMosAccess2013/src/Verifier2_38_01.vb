@@ -82,6 +82,7 @@ Public Class Verifier2_38_01
 
             For index = 0 To objReports.Count - 1
 
+                Access15Manager.ComObjectRelease(objReport)
                 objReport = objReports(index)
 
                 If ReportName.Equals(objReport.Name) = False Then
@@ -95,6 +96,7 @@ Public Class Verifier2_38_01
                 Dim controlCount = 0
                 For j = 0 To objControls.Count - 1
 
+                    Access15Manager.ComObjectRelease(objControl)
                     objControl = objControls.Item(j)
 
                     ' A matching control is counted and skips the other-colour check. Any other

@@ -58,6 +58,7 @@ Public Class Verifier2_39_01
 
             For i As Integer = 0 To objReports.Count - 1
 
+                Access15Manager.ComObjectRelease(objReport)
                 objReport = objReports(i)
 
                 If ReportName.Equals(objReport.Name) = False Then
@@ -76,6 +77,7 @@ Public Class Verifier2_39_01
                     objControls = objSection.Controls
 
                     For j = 0 To objControls.Count - 1
+                        Access15Manager.ComObjectRelease(objControl)
                         objControl = objControls.Item(j)
 
                         If TypeOf objControl Is Microsoft.Office.Interop.Access.TextBox Then
@@ -141,6 +143,7 @@ Public Class Verifier2_39_01
 
             For index = 0 To objReports.Count - 1
 
+                Access15Manager.ComObjectRelease(objReport)
                 objReport = objReports(index)
 
                 If ReportName.Equals(objReport.Name) = False Then
@@ -163,6 +166,7 @@ Public Class Verifier2_39_01
 
                 For i = 0 To objControls.Count - 1
 
+                    Access15Manager.ComObjectRelease(objControl)
                     objControl = objControls.Item(i)
 
                     If TypeOf objControl Is Microsoft.Office.Interop.Access.TextBox = False Then

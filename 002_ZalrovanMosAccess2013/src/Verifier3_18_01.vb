@@ -68,6 +68,7 @@ Public Class Verifier3_18_01
                         Dim startAt = 0
                         Dim l_vIsExists2 = False
                         For ii = 0 To fields.Count - 1
+                            Access15Manager.ComObjectRelease(field)
                             field = fields(ii)
                             count = count + 1
                             If Not FieldName.Equals(field.Name) Then

@@ -37,6 +37,7 @@ Public Class Verifier3_28_01
             Dim result As Boolean = False
 
             For index As Integer = 0 To forms.Count - 1
+                Access15Manager.ComObjectRelease(form)
                 form = forms(index)
 
                 If Not FormName.Equals(form.Name) Then Continue For

@@ -53,6 +53,7 @@ Public Class Verifier3_29_01
 
             For index As Integer = 0 To reports.Count - 1
 
+                Access15Manager.ComObjectRelease(report)
                 report = reports(index)
 
                 If Not ReportName.Equals(report.Name) Then

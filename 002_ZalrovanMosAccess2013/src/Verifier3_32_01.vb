@@ -55,6 +55,7 @@ Public Class Verifier3_32_01
             ' ends the search after it.
             For iIndex As Integer = 0 To objForms.Count - 1
 
+                Access15Manager.ComObjectRelease(objForm)
                 objForm = objForms.Item(iIndex)
                 If FormName.Equals(objForm.Name) = False Then
                     Continue For
@@ -66,6 +67,7 @@ Public Class Verifier3_32_01
                 Dim IsNavigationControlOK As Boolean = False
 
                 For iIndex2 As Integer = 0 To objControls.Count - 1
+                    Access15Manager.ComObjectRelease(objControl)
                     objControl = objControls.Item(iIndex2)
 
                     If TypeOf (objControl) Is NavigationControl Then

@@ -55,6 +55,7 @@ Public Class Verifier3_33_01
             Dim IsMove0 As Boolean = False
             For iIndex As Integer = 0 To objForms.Count - 1
 
+                Access15Manager.ComObjectRelease(objForm)
                 objForm = objForms.Item(iIndex)
                 ' The name comparison is ordinal and case-sensitive.
                 If Not Me.FormName.Equals(objForm.Name) Then Continue For

@@ -185,6 +185,7 @@ Public Class Verifier4_33_01
                     Try
                         controls = section.Controls
                         For j As Integer = 0 To controls.Count - 1
+                            Access15Manager.ComObjectRelease(control)
                             control = controls(j)
                             If Not ControlName.Equals(control.Name) Then
                                 Continue For

@@ -66,6 +66,7 @@ Public Class Verifier4_38_01
 
                         Dim headerTextPostions As Dictionary(Of String, Integer) = New Dictionary(Of String, Integer)
                         For j As Integer = 0 To controls.Count - 1
+                            Access15Manager.ComObjectRelease(ctrl)
                             ctrl = controls.Item(j)
                             ' Text boxes whose names start with テキスト are left out of the ordering.
                             If TypeOf ctrl Is Access.TextBox AndAlso Not ctrl.Name.StartsWith("テキスト") Then
