@@ -37,7 +37,7 @@ Public Class Verifier2_28_01
         Dim app As Access.Application = WorkOfficeManager.Application
 
         Dim db As Database = Nothing
-        Dim pj As Access.CurrentProject = app.CurrentProject
+        Dim pj As Access.CurrentProject = Nothing
         Dim fms As Access.Forms = Nothing
         Try
             db = app.CurrentDb

@@ -42,7 +42,7 @@ Public Class Verifier2_29_01
         Dim app As Microsoft.Office.Interop.Access.Application = WorkOfficeManager.Application
 
         Dim db As Microsoft.Office.Interop.Access.Dao.Database = Nothing
-        Dim currentProject As CurrentProject = app.CurrentProject
+        Dim currentProject As CurrentProject = Nothing
 
         Dim forms As Forms = Nothing
         Try

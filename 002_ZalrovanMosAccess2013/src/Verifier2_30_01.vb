@@ -37,7 +37,7 @@ Public Class Verifier2_30_01
         Dim app As Microsoft.Office.Interop.Access.Application = WorkOfficeManager.Application
 
         Dim db As Microsoft.Office.Interop.Access.Dao.Database = Nothing
-        Dim currentProject As Microsoft.Office.Interop.Access.CurrentProject = app.CurrentProject
+        Dim currentProject As Microsoft.Office.Interop.Access.CurrentProject = Nothing
         Dim forms As Microsoft.Office.Interop.Access.Forms = Nothing
 
         Try

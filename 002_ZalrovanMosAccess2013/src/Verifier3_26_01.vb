@@ -28,7 +28,7 @@ Public Class Verifier3_26_01
 
         Dim db As Access.Dao.Database = Nothing
 
-        Dim currentProj As Access.CurrentProject = app.CurrentProject
+        Dim currentProj As Access.CurrentProject = Nothing
 
         Dim forms As Access.Forms = Nothing
 

@@ -27,7 +27,7 @@ Public Class Verifier3_27_01
 
         Dim db As Access.Dao.Database = Nothing
 
-        Dim currentProj As Access.CurrentProject = app.CurrentProject
+        Dim currentProj As Access.CurrentProject = Nothing
 
         Dim forms As Access.Forms = Nothing
 

@@ -31,7 +31,7 @@ Public Class Verifier4_25_01
 
 		Dim access As Application = Me.WorkOfficeManager.Application
 		Dim db As Dao.Database = Nothing
-		Dim currentProject As CurrentProject = access.CurrentProject
+		Dim currentProject As CurrentProject = Nothing
 		Dim forms As Forms = Nothing
 
 		Try
