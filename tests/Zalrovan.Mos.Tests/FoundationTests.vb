@@ -61,6 +61,17 @@ Public Class FoundationTests
         ' The test run registers the stand-in as an install does: ProgID and a .accdb program of file version 15.
         Assert.True(Access15Manager.Instance.IsInstalledApplication)
         Assert.False(Access15Manager.Instance.IsInstalled2016Application)
+        ' An install whose program path has no spaces may still quote it.
+        Using command = Registry.ClassesRoot.OpenSubKey("access.application.15\shell\open\command", True)
+            Dim registered = CStr(command.GetValue(""))
+            Dim exe = registered.Substring(0, registered.IndexOf(" "c))
+            command.SetValue("", $"""{exe}"" ""%1""")
+            Try
+                Assert.True(Access15Manager.Instance.IsInstalledApplication)
+            Finally
+                command.SetValue("", registered)
+            End Try
+        End Using
     End Sub
 
     <Fact>

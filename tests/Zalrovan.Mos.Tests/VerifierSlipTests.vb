@@ -88,4 +88,20 @@ Public Class VerifierSlipTests
                                  End Sub))
         Assert.False(Grade(2, 39, Sub(db) ClosedSection(db, "都道府県別リスト", 0).Elements("Control").Remove()))
     End Sub
+
+    <Fact>
+    Public Sub Query4_18FailsAWrongField()
+        Dim query = Function(fifth As String) New Action(Of XElement)(
+            Sub(db)
+                Dim q = <Query Name="ツアー予約リスト" Type="0"><SQL>SELECT 顧客情報.顧客ID FROM 顧客情報;</SQL></Query>
+                For Each f In {"顧客情報.顧客ID", "顧客情報.氏名", "顧客情報.フリガナ", "顧客情報.都道府県", fifth, "ツアー.コース名", "ツアー.食事付", "予約.人数"}
+                    Dim parts = f.Split("."c)
+                    q.Add(<Field Name=<%= parts(1) %> SourceTable=<%= parts(0) %> SourceField=<%= parts(1) %> Type="10"/>)
+                Next
+                db.Add(q)
+            End Sub)
+        Assert.True(Grade(4, 18, query("顧客情報.住所")))
+        ' Eight fields, one of them not asked for: the seven right ones alone are not enough.
+        Assert.False(Grade(4, 18, query("予約.予約ID")))
+    End Sub
 End Class
