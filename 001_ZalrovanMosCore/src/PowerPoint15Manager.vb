@@ -665,7 +665,7 @@ Public Class PowerPoint15Manager
 		' Files\Microsoft, Office\Office15\POWERPNT.EXE" and more. Tokens are joined with one
 		' space until a token ends in a quote. If the tokens run out first, the method returns
 		' False.
-		Do While executableFilePathItem.StartsWith(CStr("""")) AndAlso Not (executableFilePathItem.Length > 1 AndAlso executableFilePathItem.EndsWith(CStr("""")))
+		Do While executableFilePathItem.StartsWith("""") AndAlso Not (executableFilePathItem.Length > 1 AndAlso executableFilePathItem.EndsWith(""""))
 			executableFilePathIndex += 1
 			If executableFilePaths.Length < executableFilePathIndex + 1 Then
 				Return False
@@ -674,7 +674,7 @@ Public Class PowerPoint15Manager
 			executableFilePathItem = executableFilePathItem & Space(1)
 			executableFilePathItem = executableFilePathItem & executableFilePaths(executableFilePathIndex)
 
-			If executableFilePathItem.EndsWith(CStr("""")) Then
+			If executableFilePathItem.EndsWith("""") Then
 				Exit Do
 			End If
 		Loop
