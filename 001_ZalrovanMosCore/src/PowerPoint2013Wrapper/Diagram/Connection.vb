@@ -19,9 +19,9 @@ Namespace PowerPoint2013Wrapper.Diagram
         Private ReadOnly _sourcePosition As UInt32
         ''' <summary>
         ''' This value is used when the Type attribute is absent, so a missing type is reported as
-        ''' UnknownRelationship.
+        ''' ParentOf, the schema's default.
         ''' </summary>
-        Private ReadOnly _type As D.ConnectionValues = D.ConnectionValues.UnknownRelationship
+        Private ReadOnly _type As D.ConnectionValues = D.ConnectionValues.ParentOf
 
         Public Sub New(document As PresentationDocument, source As D.Connection)
 
