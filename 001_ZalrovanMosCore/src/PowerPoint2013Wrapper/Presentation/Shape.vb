@@ -64,10 +64,9 @@ Namespace PowerPoint2013Wrapper.Presentation
         End Property
 
         ''' <summary>
-        ''' The return type is a non-nullable enum, so each Return Nothing below yields the enum's
-        ''' zero value, not a null.
+        ''' Nothing for a shape that is not a placeholder.
         ''' </summary>
-        Public ReadOnly Property PlaceHolderType As PlaceholderValues
+        Public ReadOnly Property PlaceHolderType As PlaceholderValues?
             Get
                 If Source.NonVisualShapeProperties Is Nothing Then Return Nothing
                 If Source.NonVisualShapeProperties.ApplicationNonVisualDrawingProperties Is Nothing Then Return Nothing

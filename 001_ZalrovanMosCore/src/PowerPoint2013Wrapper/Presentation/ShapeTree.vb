@@ -82,9 +82,7 @@ Namespace PowerPoint2013Wrapper.Presentation
         End Sub
 
         Public Function GetByPlaceHolderType(type As PlaceholderValues) As IEnumerable(Of Shape)
-            ' Shapes that are not placeholders report the enum's zero value, so querying for that
-            ' value returns them as well.
-            Return Me.Where(Function(s) s.PlaceHolderType = type)
+            Return Me.Where(Function(s) s.PlaceHolderType.Equals(type))
         End Function
         
     End Class
