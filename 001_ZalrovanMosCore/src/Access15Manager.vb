@@ -455,6 +455,11 @@ Public Class Access15Manager
                 Try
                     docmd.Save(objectType, objectName)
                 Catch ex As Exception
+                    ' A failed save is passed on to the caller, after the watchers are aborted.
+                    For Each thread In threads
+                        thread.Abort()
+                    Next
+                    Throw
                 End Try
             End If
 
