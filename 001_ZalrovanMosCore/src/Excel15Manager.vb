@@ -59,6 +59,14 @@ Public Class Excel15Manager
     Private _files As Hashtable
     Private _workbooks As Workbooks
     Private WithEvents _application As Microsoft.Office.Interop.Excel.Application
+    Public ReadOnly Property Application() As Microsoft.Office.Interop.Excel.Application
+        Get
+            If _application Is Nothing Then
+                _application = CType(CreateObject(ApplicationProgID), Microsoft.Office.Interop.Excel.Application)
+            End If
+            Return _application
+        End Get
+    End Property
     ''' <summary>
     ''' Fetched once from Application and reused on later calls.
     ''' </summary>
@@ -354,8 +362,7 @@ Public Class Excel15Manager
     Protected Overrides Function SaveWithOutFileInner() As List(Of System.IO.FileInfo)
         Dim ret As New List(Of System.IO.FileInfo)
         Try
-            ' Keeps SaveAs from prompting, for example when the .xlsx target already exists. If an
-            ' exception ends the loop, alerts stay off, because they are restored only on success.
+            ' Keeps SaveAs from prompting, for example when the .xlsx target already exists.
             Me.Application.DisplayAlerts = False
             For Each book As Workbook In Me.Application.Workbooks
                 If book.FileFormat = XlFileFormat.xlOpenXMLWorkbook _
@@ -374,7 +381,7 @@ Public Class Excel15Manager
             Next
             Me.Application.DisplayAlerts = True
             Return ret
-        Catch exp As COMException
+        Catch exp As COMException When Me._application Is Nothing
             '開いているファイル（Application）無しの場合はNo-Op
             Return ret
         Catch exp As Exception
@@ -385,6 +392,7 @@ Public Class Excel15Manager
                 Case RPC_E_CALL_REJECTED
                     Return ret
                 Case Else
+                    Me.Application.DisplayAlerts = True
                     MessageBox.Show(exp.ToString())
                     Throw
             End Select
