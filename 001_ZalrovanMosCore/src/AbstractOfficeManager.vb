@@ -20,7 +20,6 @@ Public MustInherit Class AbstractOfficeManager
 
     Private _lastStatus As AbstractStatus
     Private _isVisible As Boolean
-    Private _application As Object
 
 #Region "各マネージャーが定めるもの"
     Protected MustOverride ReadOnly Property ApplicationProgID As String
@@ -75,18 +74,6 @@ Public MustInherit Class AbstractOfficeManager
         Return NewDefaultStatus()
     End Function
 #End Region
-
-    ''' <summary>
-    ''' ProgIDから遅延バインディングで起動したアプリケーション。最初の参照で起動します。
-    ''' </summary>
-    Protected ReadOnly Property Application As Object
-        Get
-            If _application Is Nothing Then
-                _application = CreateObject(ApplicationProgID)
-            End If
-            Return _application
-        End Get
-    End Property
 
     Public Property Visible As Boolean
         Get
